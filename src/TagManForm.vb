@@ -1,0 +1,5 @@
+''' <summary>
+''' Controls and layout come only from InitializeComponent; no event handlers here.
+''' </summary>
+Public Class TagManForm
+End Class
