@@ -121,7 +121,7 @@ Public Class DesignerForm
             lstToolbox.Items.Clear()
 
             ' Add each type registered in ObjectFactory
-            For Each typeName In ObjectFactory.KnownTypes().OrderBy(Function(t) t)
+            For Each typeName As String In ObjectFactory.KnownTypes().OrderBy(Function(t) t)
                 lstToolbox.Items.Add(typeName)
             Next
         Catch ex As Exception

@@ -1,5 +1,5 @@
 Imports System.IO
-Imports System.Text.Encoding
+Imports System.Text
 
 Public Class ucDataTableView
 
@@ -909,7 +909,7 @@ Public Class ucDataTableView
             End If
 
             ' Export to CSV file (Excel can open this)
-            Using writer As New StreamWriter(filePath, False, UTF8)
+            Using writer As New StreamWriter(filePath, False, Encoding.UTF8)
                 ' Write header row
                 Dim headerLine As New List(Of String)
                 For Each column As DataColumn In exportTable.Columns

@@ -972,7 +972,7 @@ Public Class ucTrendAdaptive
             table.Controls.Add(separator)
 
             ' Add value for each series
-            For Each data In displayData
+            For Each data As CrosshairValueData In displayData
                 ' Create row container
                 Dim rowPanel As New Panel()
                 rowPanel.AutoSize = True

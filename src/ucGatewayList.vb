@@ -1,0 +1,24 @@
+''' <summary>
+''' Tag manager list of gateways (gtable), edited through Pgateway.
+''' </summary>
+Public Class ucGatewayList
+    Inherits ucConfigList
+
+    Public Sub New()
+        MyBase.New(canCopy:=True)
+    End Sub
+
+    Protected Overrides ReadOnly Property IdColumn As String = "g_id"
+
+    Protected Overrides Function FetchAll() As DataTable
+        Return New Gsql().FetchAll()
+    End Function
+
+    Protected Overrides Function CreateDialog(id As Integer, isCopy As Boolean) As Form
+        Return New Pgateway With {.g_id = CShort(id), .IsCopy = isCopy}
+    End Function
+
+    Protected Overrides Function DeleteRow(id As Integer) As Boolean
+        Return New Gsql().Delete(id)
+    End Function
+End Class
