@@ -13,7 +13,6 @@ Public Class RuntimeCanvas
 
     Public Sub New()
         DoubleBuffered = True
-        AutoScroll = True
     End Sub
 
     ''' <summary>
@@ -30,7 +29,6 @@ Public Class RuntimeCanvas
 
         CurrentScreen = screen
         If screen IsNot Nothing AndAlso screen.Objects IsNot Nothing Then
-            AutoScrollMinSize = New Size(screen.Width, screen.Height)
             For Each obj In screen.Objects.OrderBy(Function(o) o.ZOrder)
                 AddObject(obj, Point.Empty)
             Next
@@ -49,8 +47,8 @@ Public Class RuntimeCanvas
         If obj.CreateAsRuntimeControl Then
             Dim ctrl = obj.CreateRuntimeControl()
             If ctrl IsNot Nothing Then
-                ctrl.Left += offset.X + AutoScrollPosition.X
-                ctrl.Top += offset.Y + AutoScrollPosition.Y
+                ctrl.Left += offset.X
+                ctrl.Top += offset.Y
                 Controls.Add(ctrl)
             End If
         End If
@@ -102,8 +100,7 @@ Public Class RuntimeCanvas
         If CurrentScreen Is Nothing OrElse CurrentScreen.Objects Is Nothing Then Return
         Dim g = e.Graphics
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-        g.TranslateTransform(AutoScrollPosition.X, AutoScrollPosition.Y)
-        DrawScreenBackground(g, New Rectangle(Point.Empty, New Size(Math.Max(ClientSize.Width, CurrentScreen.Width), Math.Max(ClientSize.Height, CurrentScreen.Height))))
+        DrawScreenBackground(g, ClientRectangle)
         For Each obj In CurrentScreen.Objects.OrderBy(Function(o) o.ZOrder)
             ' An object with a live control is shown by that control.
             If obj.CreateAsRuntimeControl Then Continue For
@@ -146,8 +143,7 @@ Public Class RuntimeCanvas
     Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
         MyBase.OnMouseClick(e)
         If CurrentScreen Is Nothing OrElse CurrentScreen.Objects Is Nothing Then Return
-        Dim pt As New Point(e.X - AutoScrollPosition.X, e.Y - AutoScrollPosition.Y)
-        Dim hit = CurrentScreen.Objects.OrderByDescending(Function(o) o.ZOrder).FirstOrDefault(Function(o) o.HitTest(pt))
+        Dim hit = CurrentScreen.Objects.OrderByDescending(Function(o) o.ZOrder).FirstOrDefault(Function(o) o.HitTest(e.Location))
         If hit IsNot Nothing AndAlso hit.IsClickable Then hit.ExecuteClickAction()
     End Sub
 End Class

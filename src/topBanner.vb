@@ -9,8 +9,8 @@ Public Class topBanner
             Dim mainHeading As String = AppSettingsManager.GetValue(Of String)("MainHeading", "MONITORING SYSTEM")
             Dim subHeading As String = AppSettingsManager.GetValue(Of String)("SubHeading", "Plant Name - Location")
 
-            Dim leftLogoPath As String = SharedGlobals.HeaderLogo & "\LeftLogo.png"
-            Dim rightLogoPath As String = SharedGlobals.HeaderLogo & "\RightLogo.png"
+            Dim leftLogoPath As String = Path.Combine(SharedGlobals.HeaderLogo, "LeftLogo.png")
+            Dim rightLogoPath As String = Path.Combine(SharedGlobals.HeaderLogo, "RightLogo.png")
 
             MainHeadingLabel.Text = mainHeading
             SubHeadingLabel.Text = subHeading

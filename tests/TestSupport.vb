@@ -1,0 +1,62 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' Reaching the forms' private event handlers, pumping the message loop while an Async Sub
+''' finishes, and answering the modal dialogs the handlers open.
+''' </summary>
+Public Module TestSupport
+    Private Const AnyMember As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public
+
+    Public Function CallPrivate(target As Object, name As String, ParamArray args As Object()) As Object
+        Return target.GetType().GetMethod(name, AnyMember).Invoke(target, args)
+    End Function
+
+    Public Function GetPrivate(target As Object, name As String) As Object
+        Return target.GetType().GetField(name, AnyMember).GetValue(target)
+    End Function
+
+    Public Sub SetPrivate(target As Object, name As String, value As Object)
+        target.GetType().GetField(name, AnyMember).SetValue(target, value)
+    End Sub
+
+    Public Function PumpUntil(condition As Func(Of Boolean), Optional seconds As Double = 15) As Boolean
+        Dim deadline = DateTime.Now.AddSeconds(seconds)
+        While Not condition() AndAlso DateTime.Now < deadline
+            Application.DoEvents()
+            Thread.Sleep(10)
+        End While
+        Return condition()
+    End Function
+
+    ''' <summary>
+    ''' Until disposed, every modal dialog opened on this thread is closed with the given result
+    ''' (and counted), so a handler's MessageBox does not wait for a person.
+    ''' </summary>
+    Public Class DialogAnswerer
+        Implements IDisposable
+        Private WithEvents Ticker As New Windows.Forms.Timer With {.Interval = 50}
+        Private ReadOnly answer As DialogResult
+        Public Property Answered As Integer
+
+        Public Sub New(result As DialogResult)
+            answer = result
+            Ticker.Start()
+        End Sub
+
+        Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
+            For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                f.DialogResult = answer
+                Answered += 1
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Ticker.Dispose()
+        End Sub
+    End Class
+
+    Public Function Click(x As Integer, y As Integer) As MouseEventArgs
+        Return New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+    End Function
+End Module
