@@ -29,7 +29,7 @@ Public Class StandIns
         Dim dbManager As New DatabaseManager()
     End Sub
 
-    Private Shared Function FreePort() As Integer
+    Public Shared Function FreePort() As Integer
         Dim l As New TcpListener(IPAddress.Loopback, 0)
         l.Start()
         Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
@@ -37,20 +37,20 @@ Public Class StandIns
         Return port
     End Function
 
-    Private Sub Start(exe As String, args As String, port As Integer)
+    Public Function Start(exe As String, args As String, port As Integer) As Process
         Dim p = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe)}"" {args}") With {.UseShellExecute = False})
         processes.Add(p)
         For i = 1 To 100
             Try
                 Using c As New TcpClient("127.0.0.1", port)
-                    Return
+                    Return p
                 End Using
             Catch ex As SocketException
                 Thread.Sleep(100)
             End Try
         Next
         Throw New InvalidOperationException(exe & " did not start")
-    End Sub
+    End Function
 
     ''' <summary>
     ''' The Modbus slave rereads this file for every request.
@@ -69,11 +69,6 @@ Public Class StandIns
                 cmd.ExecuteNonQuery()
             End Using
         Next
-    End Sub
-
-    Public Sub StopModbus()
-        processes(1).Kill()
-        processes(1).WaitForExit()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
