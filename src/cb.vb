@@ -217,7 +217,7 @@ Public Class cbGateway
 
             Dim selected As String = SelectedItem.ToString().Trim()
 
-            Dim parts = selected.Split(New Char() {"-"c}, 2, StringSplitOptions.RemoveEmptyEntries)
+            Dim parts = selected.Split(New String() {" - "}, 2, StringSplitOptions.RemoveEmptyEntries)
             ' Fewer than two parts, as when the name is empty, exits without clearing, so the
             ' previous name, address and id remain.
             If parts.Length < 2 Then Exit Sub

@@ -60,3 +60,36 @@ Public Module TestSupport
         Return New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
     End Function
 End Module
+
+''' <summary>
+''' Until disposed, the first modal T opened on this thread gets the action, as a person would
+''' fill it in and press its button; a T still open a moment later is cancelled.
+''' </summary>
+Public Class DialogDriver(Of T As Form)
+    Implements IDisposable
+    Private WithEvents Ticker As New Windows.Forms.Timer With {.Interval = 50}
+    Private ReadOnly action As Action(Of T)
+    Private handled As T
+    Public Property StayedOpen As Boolean
+
+    Public Sub New(fill As Action(Of T))
+        action = fill
+        Ticker.Start()
+    End Sub
+
+    Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
+        Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Modal)
+        If dlg Is Nothing Then Return
+        If dlg Is handled Then
+            StayedOpen = True
+            dlg.DialogResult = DialogResult.Cancel
+            Return
+        End If
+        handled = dlg
+        action(dlg)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ticker.Dispose()
+    End Sub
+End Class
