@@ -1,0 +1,107 @@
+''' <summary>
+''' Logged values: the logging schedule (R9), and the Report tab (R7).
+''' </summary>
+<Collection("StandIns")>
+Public Class LoggedValueTests
+    Private ReadOnly env As StandIns
+    Private ReadOnly day As DateTime = DateTime.Today.AddDays(-1)
+
+    Public Sub New(env As StandIns)
+        Me.env = env
+        env.ClearTables()
+    End Sub
+
+    ''' <summary>
+    ''' Station LOG1 with FLOW and LEVEL; returns the station id.
+    ''' </summary>
+    Private Shared Function Configure(ByRef flow As Integer, ByRef level As Integer, ByRef pFlow As Integer, ByRef pLevel As Integer) As Integer
+        Dim g = New Gsql().Add("GW-LOG", "10.0.0.1", 502, 5)
+        Dim dt = New Dtsql().Add("LOGTYPE")
+        Dim s = New Ssql().Add(g, dt, "LOG1", "Logged station", 1, 0)
+        flow = New Ptsql().Add("Flow", "FLOW")
+        level = New Ptsql().Add("Level", "LEVEL")
+        pFlow = New Psql().Add(dt, 4, flow, "Flow", "FLOW", "INT16", 0, 1, 0)
+        pLevel = New Psql().Add(dt, 4, level, "Level", "LEVEL", "INT16", 1, 1, 0)
+        SysTagList = New TagSql().FetchAllTags()
+        Return s
+    End Function
+
+    <Fact>
+    Public Sub One_logging_cycle_writes_each_tag_with_its_value_and_quality()
+        Dim flow, level, pFlow, pLevel As Integer
+        Dim s = Configure(flow, level, pFlow, pLevel)
+        TagDB.CreateTag("LOG1.FLOW", 0)
+        TagDB.CreateTag("LOG1.LEVEL", 0)
+        TagDB.SetTag("LOG1.FLOW", 12.5)
+        TagDB.SetTagQuality("LOG1.LEVEL", "BAD")
+        DbScheduler.LogOnce()
+
+        Dim rows = New Vsql().FetchByDevice(s, DateTime.Now.AddMinutes(-1), DateTime.Now.AddMinutes(1))
+        Assert.Equal(2, rows.Rows.Count)
+        Dim flowRow = rows.AsEnumerable().Single(Function(r) CStr(r("v_tag")) = "LOG1.FLOW")
+        Assert.Equal({CLng(pFlow), CLng(flow), 12.5}, {flowRow("v_p_id"), flowRow("v_pt_id"), flowRow("v_value")})
+        Assert.Equal("GOOD", flowRow("v_quality"))
+        Dim levelRow = rows.AsEnumerable().Single(Function(r) CStr(r("v_tag")) = "LOG1.LEVEL")
+        Assert.Equal("BAD", levelRow("v_quality"))
+        Assert.Equal(0.0, levelRow("v_value"))
+    End Sub
+
+    ''' <summary>
+    ''' Readings of yesterday: FLOW 10, 20, 30 between 10:00 and 11:00 and 40 at 11:10; LEVEL 5 at
+    ''' 10:30.
+    ''' </summary>
+    Private Function LogReadings() As Integer
+        Dim flow, level, pFlow, pLevel As Integer
+        Dim s = Configure(flow, level, pFlow, pLevel)
+        Dim v As New Vsql()
+        v.Add(s, pFlow, flow, "LOG1.FLOW", 20, "GOOD", day.AddHours(10).AddMinutes(20))
+        v.Add(s, pFlow, flow, "LOG1.FLOW", 10, "GOOD", day.AddHours(10).AddMinutes(5))
+        v.Add(s, pFlow, flow, "LOG1.FLOW", 30, "BAD", day.AddHours(10).AddMinutes(50))
+        v.Add(s, pFlow, flow, "LOG1.FLOW", 40, "GOOD", day.AddHours(11).AddMinutes(10))
+        v.Add(s, pLevel, level, "LOG1.LEVEL", 5, "GOOD", day.AddHours(10).AddMinutes(30))
+        Return s
+    End Function
+
+    Private Shared Sub PickAllTags(pick As Action)
+        Using New DialogDriver(Of pTagSelection)(Sub(d)
+                                                     CallPrivate(d, "btnSelectAll_Click", d, EventArgs.Empty)
+                                                     CallPrivate(d, "btnOK_Click", d, EventArgs.Empty)
+                                                 End Sub)
+            pick()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Report_tab_buckets_each_aggregation_and_exports_csv()
+        LogReadings()
+        Dim view As New ucDataTableView()
+        Dim host As New Form()
+        host.Controls.Add(view)
+        host.Show()
+        PickAllTags(Sub() CallPrivate(view, "btnSelectTags_Click", view, EventArgs.Empty))
+        view.dtFrom.Value = day
+        view.ttFrom.Value = day.AddHours(10)
+        view.dtTo.Value = day
+        view.ttTo.Value = day.AddHours(11).AddMinutes(59)
+        view.cboInterval.SelectedItem = "1 Hour"
+
+        Dim expected As New Dictionary(Of String, Double()) From {
+            {"Average", {20, 40}}, {"Minimum", {10, 40}}, {"Maximum", {30, 40}}, {"First", {10, 40}}, {"Last", {30, 40}}, {"Closest Value", {10, 40}}}
+        For Each method In expected
+            view.cboAggMethod.SelectedItem = method.Key
+            CallPrivate(view, "btnLoadData_Click", view, EventArgs.Empty)
+            Dim table = CType(view.dgvDataTable.DataSource, DataTable)
+            Assert.Equal({day.AddHours(10), day.AddHours(11)}, table.AsEnumerable().Select(Function(r) CDate(r("Time"))))
+            Assert.Equal(method.Value, table.AsEnumerable().Select(Function(r) CDbl(r("LOG1.FLOW"))))
+            Assert.Equal(5.0, table.Rows(0)("LOG1.LEVEL"))
+            Assert.True(IsDBNull(table.Rows(1)("LOG1.LEVEL")))
+        Next
+
+        Dim csv = Path.Combine(Path.GetTempPath(), $"report-{Guid.NewGuid():N}.csv")
+        CallPrivate(view, "ExportToExcel", csv)
+        Dim lines = File.ReadAllLines(csv)
+        Assert.Equal("Time,LOG1.FLOW,LOG1.LEVEL", lines(0))
+        Assert.Equal($"{day.AddHours(10):dd/MM/yyyy} 10:00:00,10,5", lines(1))
+        host.Close()
+    End Sub
+End Class
