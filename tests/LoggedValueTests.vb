@@ -1,5 +1,5 @@
 ''' <summary>
-''' Logged values: the logging schedule (R9), and the Report tab (R7).
+''' Logged values: the logging schedule (R9), the Report tab (R7) and the Trend tab (R8).
 ''' </summary>
 <Collection("StandIns")>
 Public Class LoggedValueTests
@@ -102,6 +102,53 @@ Public Class LoggedValueTests
         Dim lines = File.ReadAllLines(csv)
         Assert.Equal("Time,LOG1.FLOW,LOG1.LEVEL", lines(0))
         Assert.Equal($"{day.AddHours(10):dd/MM/yyyy} 10:00:00,10,5", lines(1))
+        host.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Trend_tab_plots_a_series_per_tag_zooms_and_exports_an_image()
+        LogReadings()
+        Dim trend As New ucTrendAdaptive()
+        Dim host As New Form With {.Size = New Size(1000, 600)}
+        trend.Dock = DockStyle.Fill
+        host.Controls.Add(trend)
+        host.Show()
+        PickAllTags(Sub() CallPrivate(trend, "btnSelectTags_Click", trend, EventArgs.Empty))
+        trend.dtFrom.Value = day
+        trend.ttFrom.Value = day.AddHours(9)
+        trend.dtTo.Value = day
+        trend.ttTo.Value = day.AddHours(12)
+        CallPrivate(trend, "btnPlotTrend_Click", trend, EventArgs.Empty)
+
+        Dim chart = CType(GetPrivate(trend, "trendChart"), DataVisualization.Charting.Chart)
+        Assert.Equal({"LOG1.FLOW", "LOG1.LEVEL"}, chart.Series.Select(Function(s) s.Name))
+        Dim flow = chart.Series("LOG1.FLOW").Points
+        Assert.Equal({10.0, 20.0, 30.0, 40.0}, flow.Select(Function(p) p.YValues(0)))
+        Assert.Equal(day.AddHours(10).AddMinutes(5), DateTime.FromOADate(flow(0).XValue))
+        ' A reading that is not GOOD is marked; the Y axis spans the values with 5% to spare.
+        Assert.Equal(DataVisualization.Charting.MarkerStyle.Cross, flow(2).MarkerStyle)
+        Assert.Equal(3.25, chart.ChartAreas(0).AxisY.Minimum, 6)
+        Assert.Equal(41.75, chart.ChartAreas(0).AxisY.Maximum, 6)
+
+        ' Dragging across the plot zooms the time axis; Reset shows the whole range again.
+        chart.Refresh()
+        Dim area = chart.ChartAreas(0)
+        Dim left = CInt(area.AxisX.ValueToPixelPosition(day.AddHours(10).AddMinutes(10).ToOADate()))
+        Dim right = CInt(area.AxisX.ValueToPixelPosition(day.AddHours(10).AddMinutes(40).ToOADate()))
+        Dim y = CInt(area.AxisY.ValueToPixelPosition(20))
+        CallPrivate(chart, "OnMouseDown", Click(left, y))
+        CallPrivate(chart, "OnMouseMove", Click(right, y))
+        CallPrivate(chart, "OnMouseUp", Click(right, y))
+        Assert.True(area.AxisX.ScaleView.IsZoomed)
+        Assert.Equal(day.AddHours(10).AddMinutes(10), DateTime.FromOADate(area.AxisX.ScaleView.ViewMinimum), TimeSpan.FromMinutes(2))
+        CallPrivate(trend, "btnReset_Click", trend, EventArgs.Empty)
+        Assert.False(area.AxisX.ScaleView.IsZoomed)
+
+        Dim image = Path.Combine(Path.GetTempPath(), $"trend-{Guid.NewGuid():N}.png")
+        chart.SaveImage(image, DataVisualization.Charting.ChartImageFormat.Png)
+        Using saved As New Bitmap(image)
+            Assert.Equal(chart.Size, saved.Size)
+        End Using
         host.Close()
     End Sub
 End Class
