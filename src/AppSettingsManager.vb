@@ -8,7 +8,7 @@ Imports Newtonsoft.Json
 Public Class AppSettingsManager
     Private Shared ReadOnly lockObj As New Object()
 
-    Public Shared ReadOnly Property SettingsFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "settings.json")
+    Private Shared ReadOnly SettingsFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "settings.json")
 
     ''' <summary>
     ''' A missing key, or a value that does not convert to T, gives defaultValue.

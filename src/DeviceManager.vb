@@ -48,12 +48,6 @@ Public Class DeviceManager
         Return GetDevice(deviceName)?.PrvStatus
     End Function
 
-    Public Function DeleteDevice(deviceName As String) As Boolean
-        SyncLock lockObj
-            Return devices.Remove(deviceName)
-        End SyncLock
-    End Function
-
     ''' <summary>
     ''' Refused when newName is already used; the entry moves with its status.
     ''' </summary>

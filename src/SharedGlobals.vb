@@ -18,7 +18,7 @@ Public Module SharedGlobals
     ''' <summary>
     ''' Server and login without a database; the setting DbConnection points them at the server.
     ''' </summary>
-    Public ReadOnly Property DbServerConStg As String
+    Private ReadOnly Property DbServerConStg As String
         Get
             Return AppSettingsManager.GetValue("DbConnection", "Data Source=127.0.0.1,1433;User ID=sa;Password=scada")
         End Get
