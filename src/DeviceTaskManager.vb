@@ -118,7 +118,9 @@ Public Module DeviceTaskManager
                 Dim allGood As Boolean = True
                 For Each row In station
                     Dim sysTag = row("sys_tag").ToString().Trim()
-                    Dim value = reader.ReadRegisters(CInt(row("p_mr_t")), CByte(row("d_add")), CUShort(row("p_add")), row("p_type").ToString().Trim())
+                    ' An address beyond Modbus' 0 to 65535 is read as a failed read.
+                    Dim address = CInt(row("p_add"))
+                    Dim value = If(address > UShort.MaxValue, Nothing, reader.ReadRegisters(CInt(row("p_mr_t")), CByte(row("d_add")), CUShort(address), row("p_type").ToString().Trim()))
                     If value Is Nothing Then
                         allGood = False
                         TagDB.SetTagQuality(sysTag, "BAD")
