@@ -33,12 +33,11 @@ Public MustInherit Class ucConfigList
         AddButton("Delete", AddressOf DeleteSelected)
     End Sub
 
-    Protected Function AddButton(text As String, action As Action) As Button
+    Private Sub AddButton(text As String, action As Action)
         Dim btn As New Button With {.Text = text, .Width = 110, .Height = 28}
         AddHandler btn.Click, Sub() action()
         ButtonBar.Controls.Add(btn)
-        Return btn
-    End Function
+    End Sub
 
     Protected Overrides Sub OnLoad(e As EventArgs)
         MyBase.OnLoad(e)
