@@ -91,18 +91,6 @@ Public Class DesignerCanvas
             ' Detect nearest object
             Dim hitObject As GraphicObject = HitTestTopMost(pt)
 
-            ' Begin selection rectangle (rubber band) if clicked empty canvas and no tool mode
-            If hitObject Is Nothing AndAlso CurrentMode = ToolMode.None AndAlso Not IsResizing AndAlso Not IsMoving Then
-                IsSelecting = True
-                ' SelectionStart is kept in screen (client) pixels. OnMouseMove converts it to
-                ' canvas coordinates on every move, so a zoom change mid-drag is still
-                ' handled.
-                SelectionStart = e.Location
-                SelectionRect = New Rectangle(e.Location, Size.Empty)
-                SelectedObjects.Clear()
-                SelectedObject = Nothing
-            End If
-
             ' Resized if point is on a resize handle of selected object
             If SelectedObject IsNot Nothing Then
                 Dim [handles] As List(Of Rectangle) = GetResizeHandles(SelectedObject)
@@ -142,7 +130,20 @@ Public Class DesignerCanvas
                 If CanvasToScreen(moveHandle).Contains(e.Location) Then
                     IsMoving = True
                     MoveStartPoint = e.Location
+                    Return
                 End If
+            End If
+
+            ' Begin selection rectangle (rubber band) if clicked empty canvas and no tool mode
+            If hitObject Is Nothing AndAlso CurrentMode = ToolMode.None AndAlso Not IsResizing AndAlso Not IsMoving Then
+                IsSelecting = True
+                ' SelectionStart is kept in screen (client) pixels. OnMouseMove converts it to
+                ' canvas coordinates on every move, so a zoom change mid-drag is still
+                ' handled.
+                SelectionStart = e.Location
+                SelectionRect = New Rectangle(e.Location, Size.Empty)
+                SelectedObjects.Clear()
+                SelectedObject = Nothing
             End If
 
             If hitObject IsNot Nothing Then
@@ -663,7 +664,7 @@ Public Class DesignerCanvas
 
     Private Sub DrawScreenBackground(g As Graphics)
         Try
-            Dim r = ClientRectangle
+            Dim r As New Rectangle(0, 0, CurrentScreen.Width, CurrentScreen.Height)
 
             Select Case CurrentScreen.BackgroundMode
                 Case ScadaScreen.ScreenBackgroundMode.Solid

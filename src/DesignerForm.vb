@@ -223,6 +223,7 @@ Public Class DesignerForm
                 newObject.ZOrder = DCanvas.CurrentScreen.Objects.Count + 1
                 ' Add to current screen
                 DCanvas.CurrentScreen.Objects.Add(newObject)
+                DCanvas.SaveSnapshot()
                 ' Redraw
                 DCanvas.Invalidate()
 
@@ -245,6 +246,8 @@ Public Class DesignerForm
             If File.Exists(searchPath) Then
                 ' Try to load the screen
                 DCanvas.CurrentScreen = ScadaFileHelper.LoadScreen(selectedScreen)
+                DCanvas.UndoMgr = New UndoManager()
+                DCanvas.SaveSnapshot()
 
                 DCanvas.ZoomReset()
 
@@ -268,6 +271,8 @@ Public Class DesignerForm
                 ' An unsaved blank screen with that name replaces the canvas; a file appears only
                 ' on the next save.
                 DCanvas.CurrentScreen = New ScadaScreen With {.Name = selectedScreen}
+                DCanvas.UndoMgr = New UndoManager()
+                DCanvas.SaveSnapshot()
                 DCanvas.ZoomReset()
                 UpdateZoomDisplay()
 
@@ -306,6 +311,8 @@ Public Class DesignerForm
             Dim newScreenName As String = GetScreenNamer(0)
 
             DCanvas.CurrentScreen = New ScadaScreen With {.Name = newScreenName}
+            DCanvas.UndoMgr = New UndoManager()
+            DCanvas.SaveSnapshot()
 
             DCanvas.ZoomReset()
             UpdateZoomDisplay()
@@ -354,7 +361,7 @@ Public Class DesignerForm
         End Try
     End Sub
 
-    Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click
+    Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click, tsbOpen.Click
         Try
             If lstScreens.SelectedItem Is Nothing Then Return
 
@@ -364,6 +371,8 @@ Public Class DesignerForm
 
             If File.Exists(searchPath) Then
                 DCanvas.CurrentScreen = ScadaFileHelper.LoadScreen(selectedScreen)
+                DCanvas.UndoMgr = New UndoManager()
+                DCanvas.SaveSnapshot()
 
                 DCanvas.ZoomReset()
                 UpdateZoomDisplay()
@@ -403,8 +412,9 @@ Public Class DesignerForm
 
             ScadaFileHelper.RenameScreen(oldName, newName, SharedGlobals.ScreensFolder)
             PopulateScreenList()
-            ' PopulateScreenList clears the list, so no item is selected when this runs and
-            ' lstScreens_DoubleClick returns at its first check.
+            ' PopulateScreenList clears the list, so the renamed screen is selected again to
+            ' be opened.
+            lstScreens.SelectedItem = newName
             lstScreens_DoubleClick(lstScreens, EventArgs.Empty)
 
             Call SetStatus($"{oldName.ToString} Screen Renamed to {newName.ToString}", True)

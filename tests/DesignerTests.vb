@@ -56,6 +56,13 @@ Public Class DesignerTests
         Dim saved = ScadaFileHelper.LoadScreen(name).Objects.OfType(Of TextObject)().Single()
         Assert.Equal("P1.FLOW", saved.ValueTag)
         Assert.Equal(GraphicObject.ClickActionType.Navigation, saved.ClickAction)
+
+        ' Each object added from the toolbox is an undo step of its own.
+        f.DCanvas.HandleKey(Keys.Right)
+        f.DCanvas.HandleKey(Keys.Control Or Keys.Z)
+        Assert.Equal(50, f.DCanvas.CurrentScreen.Objects.OfType(Of TextObject)().Single().X)
+        f.DCanvas.HandleKey(Keys.Control Or Keys.Z)
+        Assert.Equal(6, f.DCanvas.CurrentScreen.Objects.Count)
         Dismiss(f)
     End Sub
 
@@ -103,21 +110,27 @@ Public Class DesignerTests
         CallPrivate(canvas, "OnMouseUp", Click(30, 25))
         Assert.Equal(New Point(20, 20), New Point(rect.X, rect.Y))
 
-        ' The right handle (index 3) straddles the middle of the right edge.
-        CallPrivate(canvas, "OnMouseDown", Click(58, 30))
+        ' The right handle (index 3) straddles the middle of the right edge; its outer half counts.
+        CallPrivate(canvas, "OnMouseDown", Click(62, 30))
         CallPrivate(canvas, "OnMouseMove", Click(90, 30))
         CallPrivate(canvas, "OnMouseUp", Click(90, 30))
         Assert.Equal(70, rect.Width)
 
+        ' The move symbol sits 16 px above and left of the object.
+        CallPrivate(canvas, "OnMouseDown", Click(10, 10))
+        CallPrivate(canvas, "OnMouseMove", Click(20, 15))
+        CallPrivate(canvas, "OnMouseUp", Click(20, 15))
+        Assert.Equal(New Point(30, 25), New Point(rect.X, rect.Y))
+
         canvas.HandleKey(Keys.Right)
         canvas.HandleKey(Keys.Shift Or Keys.Down)
-        Assert.Equal(New Point(21, 30), New Point(rect.X, rect.Y))
+        Assert.Equal(New Point(31, 35), New Point(rect.X, rect.Y))
 
         canvas.HandleKey(Keys.Control Or Keys.C)
         canvas.HandleKey(Keys.Control Or Keys.V)
         Assert.Equal(2, canvas.CurrentScreen.Objects.Count)
         Dim copy = canvas.CurrentScreen.Objects.Single(Function(o) o IsNot rect)
-        Assert.Equal(New Point(41, 50), New Point(copy.X, copy.Y))
+        Assert.Equal(New Point(51, 55), New Point(copy.X, copy.Y))
         Assert.True(copy.ZOrder > rect.ZOrder)
 
         canvas.HandleKey(Keys.Delete)
@@ -171,16 +184,33 @@ Public Class DesignerTests
         Assert.Equal("P1.RUN", mapped.FillColorTag)
         Assert.Equal(Color.Lime.ToArgb(), mapped.ColorMappings.Single().Color.ToArgb())
 
+        ' The reopened screen starts its own undo history.
+        f.DCanvas.SelectedObjects.Add(reopened.Objects.OfType(Of GaugeObject)().Single())
+        f.DCanvas.HandleKey(Keys.Right)
+        f.DCanvas.HandleKey(Keys.Control Or Keys.Z)
+        Assert.Equal("SavedByKey", f.DCanvas.CurrentScreen.Name)
+        Assert.Equal(5, f.DCanvas.CurrentScreen.Objects.OfType(Of GaugeObject)().Single().X)
+
+        f.DCanvas.CurrentScreen = New ScadaScreen With {.Name = "Blank"}
+        f.lstScreens.SelectedItem = "SavedByKey"
+        f.tsbOpen.PerformClick()
+        Assert.Equal(4, f.DCanvas.CurrentScreen.Objects.Count)
+
         f.lstScreens.SelectedItem = "SavedByKey"
         Using New DialogAnswerer(DialogResult.OK)
             f.SetAsHomeScreenToolStripMenuItem.PerformClick()
         End Using
         Assert.Equal("SavedByKey", AppSettingsManager.GetValue(Of String)("HomeScreen", ""))
 
-        ScadaFileHelper.RenameScreen("SavedByKey", "RenamedScreen", ScreensFolder)
-        Assert.Equal("RenamedScreen", ScadaFileHelper.LoadScreen("RenamedScreen").Name)
+        Using New DialogDriver(Of Form)(Sub(box)
+                                            box.Controls.OfType(Of TextBox)().Single().Text = "RenamedScreen"
+                                            box.DialogResult = DialogResult.OK
+                                        End Sub)
+            f.RenameToolStripMenuItem.PerformClick()
+        End Using
+        Assert.Equal("RenamedScreen", f.DCanvas.CurrentScreen.Name)
+        CallPrivate(f, "TsbSave_Click", f, EventArgs.Empty)
         Assert.False(File.Exists(Path.Combine(ScreensFolder, "SavedByKey.json")))
-        CallPrivate(f, "PopulateScreenList")
         f.lstScreens.SelectedItem = "RenamedScreen"
         Using New DialogAnswerer(DialogResult.Yes)
             f.DeleteToolStripMenuItem.PerformClick()
@@ -207,15 +237,15 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
-    Public Sub Gradient_background_runs_from_one_colour_to_the_other()
+    Public Sub Gradient_background_runs_from_one_colour_to_the_other_when_zoomed()
         Dim canvas As New DesignerCanvas()
         canvas.CurrentScreen = New ScadaScreen With {.Width = 200, .Height = 50, .BackgroundMode = ScadaScreen.ScreenBackgroundMode.Gradient,
             .BackgroundColor = Color.Red, .GradientColor = Color.Blue, .GradientDir = ScadaScreen.GradientDirection.Horizontal}
-        canvas.UpdateCanvasSize()
-        Using bmp As New Bitmap(200, 50)
-            canvas.DrawToBitmap(bmp, New Rectangle(0, 0, 200, 50))
-            Assert.True(bmp.GetPixel(2, 25).R > 200 AndAlso bmp.GetPixel(2, 25).B < 50)
-            Assert.True(bmp.GetPixel(197, 25).B > 200 AndAlso bmp.GetPixel(197, 25).R < 50)
+        canvas.ZoomTo(0.5F)
+        Using bmp As New Bitmap(100, 25)
+            canvas.DrawToBitmap(bmp, New Rectangle(0, 0, 100, 25))
+            Assert.True(bmp.GetPixel(1, 12).R > 200 AndAlso bmp.GetPixel(1, 12).B < 50)
+            Assert.True(bmp.GetPixel(98, 12).B > 200 AndAlso bmp.GetPixel(98, 12).R < 50)
         End Using
     End Sub
 
