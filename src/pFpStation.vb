@@ -97,6 +97,7 @@ Public Class pFpStation
             datagrid_data.Rows.Clear()
             With datagrid_data
                 .DefaultCellStyle.Font = New Font("Segoe UI", 12)
+                .RowTemplate.Height = .DefaultCellStyle.Font.Height + 8
                 .ColumnHeadersDefaultCellStyle.Font = New Font("Segoe UI", 12, FontStyle.Bold)
                 .DefaultCellStyle.ForeColor = Color.Black
                 .DefaultCellStyle.BackColor = Color.White

@@ -89,7 +89,7 @@ Public Class pTagSelection
         End Try
     End Sub
 
-    Private Sub ConfigureColumns()
+    Private Sub ConfigureColumns() Handles dgvData.DataBindingComplete
         Try
             ' Make all columns read-only except Select
             For Each column As DataGridViewColumn In dgvData.Columns

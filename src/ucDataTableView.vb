@@ -223,6 +223,18 @@ Public Class ucDataTableView
                     If loadedTags IsNot Nothing AndAlso loadedTags.Rows.Count > 0 Then
                         ' Create copy of loaded tags
                         selectedTags = loadedTags.Copy()
+                        ' Check if "Select" column exists, if not add it (before binding, so the grid
+                        ' makes a column for it)
+                        If Not selectedTags.Columns.Contains("Select") Then
+                            Dim selectColumn As New DataColumn("Select", GetType(Boolean))
+                            ' Adding a column with a default value fills the existing rows too, so every
+                            ' loaded tag starts checked.
+                            selectColumn.DefaultValue = True
+                            selectedTags.Columns.Add(selectColumn)
+
+                            ' Move to first position
+                            selectColumn.SetOrdinal(0)
+                        End If
 
                         ' Display in DataGridView
                         dgvSelectedTags.DataSource = Nothing
@@ -249,18 +261,6 @@ Public Class ucDataTableView
     ' Configure columns for selected tags display
     Private Sub ConfigureSelectedTagsColumns()
         Try
-            ' Check if "Select" column exists, if not add it
-            If Not selectedTags.Columns.Contains("Select") Then
-                Dim selectColumn As New DataColumn("Select", GetType(Boolean))
-                ' Adding a column with a default value fills the existing rows too, so every
-                ' loaded tag starts checked.
-                selectColumn.DefaultValue = True
-                selectedTags.Columns.Add(selectColumn)
-
-                ' Move to first position
-                selectColumn.SetOrdinal(0)
-            End If
-
             ' Make all columns read-only except "Select"
             For Each column As DataGridViewColumn In dgvSelectedTags.Columns
                 If column.Name <> "Select" Then
@@ -647,10 +647,9 @@ Public Class ucDataTableView
                     bucketEnd = nextBucketTime.AddSeconds(-1)
 
                 Case IntervalType.Days
-                    ' Day slots are computed here from the date alone. The range always spans one
-                    ' calendar day, whatever the day count in interval.Minutes.
+                    ' Day slots start at midnight and span the interval's day count.
                     bucketStart = bucketTime.Date
-                    nextBucketTime = bucketTime.Date.AddDays(1)
+                    nextBucketTime = AddInterval(bucketStart, interval)
                     bucketEnd = nextBucketTime.AddSeconds(-1)
 
                 Case IntervalType.Months
@@ -675,10 +674,9 @@ Public Class ucDataTableView
             For Each row As DataRow In tagData.Rows
                 Dim timeValue As DateTime = Convert.ToDateTime(row("v_time"))
 
-                ' The lower bound is inclusive and the upper bound is exclusive against bucketEnd.
-                ' For a 1 Hour slot at 09:00, bucketEnd is 09:59:59, so rows with 09:00:00 <= time
-                ' < 09:59:59 are kept.
-                If timeValue >= bucketStart AndAlso timeValue < bucketEnd Then
+                ' The lower bound is inclusive and the upper bound, the next slot's start, is
+                ' exclusive: a 1 Hour slot at 09:00 keeps rows with 09:00:00 <= time < 10:00:00.
+                If timeValue >= bucketStart AndAlso timeValue < nextBucketTime Then
                     ' Readings with a null value are left out, so a slot with only null readings
                     ' yields Nothing and becomes DBNull in the table.
                     If Not IsDBNull(row("v_value")) Then

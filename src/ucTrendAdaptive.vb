@@ -1209,6 +1209,13 @@ Public Class ucTrendAdaptive
                         ' A copy is bound so that toggling Select in the grid does not change
                         ' loadedTags, which is handed back to the selection dialog next time.
                         selectedTags = loadedTags.Copy()
+                        ' Add Select column if it doesn't exist in the DataTable (before binding)
+                        If Not selectedTags.Columns.Contains("Select") Then
+                            Dim selectColumn As New DataColumn("Select", GetType(Boolean))
+                            selectColumn.DefaultValue = True
+                            selectedTags.Columns.Add(selectColumn)
+                            selectColumn.SetOrdinal(0) ' Move to first position
+                        End If
 
                         ' Rebind the grid to the new data
                         dgvData.DataSource = Nothing
@@ -1227,14 +1234,6 @@ Public Class ucTrendAdaptive
 
     Private Sub ConfigureColumns()
         Try
-            ' Add Select column if it doesn't exist in the DataTable
-            If Not selectedTags.Columns.Contains("Select") Then
-                Dim selectColumn As New DataColumn("Select", GetType(Boolean))
-                selectColumn.DefaultValue = True
-                selectedTags.Columns.Add(selectColumn)
-                selectColumn.SetOrdinal(0) ' Move to first position
-            End If
-
             ' Make other columns read-only
             For Each column As DataGridViewColumn In dgvData.Columns
                 If column.Name <> "Select" Then

@@ -47,8 +47,8 @@ Public Class LoggedValueTests
     End Sub
 
     ''' <summary>
-    ''' Readings of yesterday: FLOW 10, 20, 30 between 10:00 and 11:00 and 40 at 11:10; LEVEL 5 at
-    ''' 10:30.
+    ''' Readings of yesterday: FLOW 10, 20 and 30 (the last in the hour's last second) between 10:00
+    ''' and 11:00 and 40 at 11:10; LEVEL 5 at 10:30.
     ''' </summary>
     Private Function LogReadings() As Integer
         Dim flow, level, pFlow, pLevel As Integer
@@ -56,7 +56,7 @@ Public Class LoggedValueTests
         Dim v As New Vsql()
         v.Add(s, pFlow, flow, "LOG1.FLOW", 20, "GOOD", day.AddHours(10).AddMinutes(20))
         v.Add(s, pFlow, flow, "LOG1.FLOW", 10, "GOOD", day.AddHours(10).AddMinutes(5))
-        v.Add(s, pFlow, flow, "LOG1.FLOW", 30, "BAD", day.AddHours(10).AddMinutes(50))
+        v.Add(s, pFlow, flow, "LOG1.FLOW", 30, "BAD", day.AddHours(10).AddMinutes(59).AddSeconds(59.5))
         v.Add(s, pFlow, flow, "LOG1.FLOW", 40, "GOOD", day.AddHours(11).AddMinutes(10))
         v.Add(s, pLevel, level, "LOG1.LEVEL", 5, "GOOD", day.AddHours(10).AddMinutes(30))
         Return s
@@ -102,6 +102,14 @@ Public Class LoggedValueTests
         Dim lines = File.ReadAllLines(csv)
         Assert.Equal("Time,LOG1.FLOW,LOG1.LEVEL", lines(0))
         Assert.Equal($"{day.AddHours(10):dd/MM/yyyy} 10:00:00,10,5", lines(1))
+
+        ' A 7 Days slot takes every reading of its seven days, not only its first day's.
+        view.dtFrom.Value = day.AddDays(-1)
+        view.cboInterval.SelectedItem = "7 Days"
+        view.cboAggMethod.SelectedItem = "Average"
+        CallPrivate(view, "btnLoadData_Click", view, EventArgs.Empty)
+        Dim week = CType(view.dgvDataTable.DataSource, DataTable)
+        Assert.Equal(25.0, week.Rows(0)("LOG1.FLOW"))
         host.Close()
     End Sub
 
