@@ -162,6 +162,7 @@ Public Class ucTrendAdaptive
             AddHandler trendChart.MouseClick, AddressOf Chart_MouseClick
             AddHandler trendChart.MouseMove, AddressOf Chart_MouseMove
             AddHandler trendChart.MouseLeave, AddressOf Chart_MouseLeave
+            AddHandler trendChart.AxisViewChanged, AddressOf UpdateAxisScalingOnZoom
 
         Catch ex As Exception
         End Try
@@ -175,6 +176,8 @@ Public Class ucTrendAdaptive
             crosshairLine.Width = 1
             crosshairLine.BackColor = Color.Red
             crosshairLine.Visible = False
+            ' Disabled, so a press on the line reaches the chart and starts its selection.
+            crosshairLine.Enabled = False
             trendChart.Controls.Add(crosshairLine)
 
             ' Create tooltip panel
@@ -1041,7 +1044,10 @@ Public Class ucTrendAdaptive
 
     Private Sub Chart_MouseLeave(sender As Object, e As EventArgs)
         Try
-
+            ' The chart also gets MouseLeave when the crosshair line is moved under the pointer.
+            If trendChart.ClientRectangle.Contains(trendChart.PointToClient(MousePosition)) Then Return
+            crosshairPanel.Visible = False
+            crosshairLine.Visible = False
         Catch ex As Exception
         End Try
     End Sub

@@ -138,9 +138,11 @@ Public Class LoggedValueTests
         Assert.Equal(3.25, chart.ChartAreas(0).AxisY.Minimum, 6)
         Assert.Equal(41.75, chart.ChartAreas(0).AxisY.Maximum, 6)
 
-        ' Dragging across the plot zooms the time axis; Reset shows the whole range again.
+        ' Dragging across the plot zooms the time axis and its interval follows; Reset shows the
+        ' whole range again.
         chart.Refresh()
         Dim area = chart.ChartAreas(0)
+        Dim wholeInterval = area.AxisX.Interval
         Dim left = CInt(area.AxisX.ValueToPixelPosition(day.AddHours(10).AddMinutes(10).ToOADate()))
         Dim right = CInt(area.AxisX.ValueToPixelPosition(day.AddHours(10).AddMinutes(40).ToOADate()))
         Dim y = CInt(area.AxisY.ValueToPixelPosition(20))
@@ -149,11 +151,22 @@ Public Class LoggedValueTests
         CallPrivate(chart, "OnMouseUp", Click(right, y))
         Assert.True(area.AxisX.ScaleView.IsZoomed)
         Assert.Equal(day.AddHours(10).AddMinutes(10), DateTime.FromOADate(area.AxisX.ScaleView.ViewMinimum), TimeSpan.FromMinutes(2))
+        Dim zoomedInterval = area.AxisX.Interval
+        Assert.True(zoomedInterval < wholeInterval)
         CallPrivate(trend, "btnReset_Click", trend, EventArgs.Empty)
         Assert.False(area.AxisX.ScaleView.IsZoomed)
+        Assert.True(area.AxisX.Interval > zoomedInterval)
 
+        ' Export Image: the file dialog is given a name and saved, then the message box closed.
         Dim image = Path.Combine(Path.GetTempPath(), $"trend-{Guid.NewGuid():N}.png")
-        chart.SaveImage(image, DataVisualization.Charting.ChartImageFormat.Png)
+        Using New DialogDriver(Of Form)(Sub(d)
+                                            Dim save = d.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "Save")
+                                            If save Is Nothing Then d.DialogResult = DialogResult.OK : Return
+                                            d.Controls.OfType(Of ComboBox)().Single(Function(c) c.Text.StartsWith("Trend_")).Text = image
+                                            save.PerformClick()
+                                        End Sub)
+            CallPrivate(trend, "btnExport_Click", trend, EventArgs.Empty)
+        End Using
         Using saved As New Bitmap(image)
             Assert.Equal(chart.Size, saved.Size)
         End Using

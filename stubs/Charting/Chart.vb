@@ -1,7 +1,8 @@
 ' Stand-in for the chart control of System.Windows.Forms.DataVisualization, which Mono ships only
 ' as a skeleton (a ChartArea there has no axes). It holds only the members that the trend views
 ' call and draws a plain line chart: title, legend, axes with labels and grids, the series with
-' their markers, a user selection that zooms the X axis, and SaveImage of what it draws.
+' their markers, a user selection that zooms the X axis (raising AxisViewChanged), and SaveImage of
+' what it draws. Setting an axis' range or interval, or a grid on or off, redraws it.
 Imports System.Collections.ObjectModel
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
@@ -96,7 +97,18 @@ Namespace System.Windows.Forms.DataVisualization.Charting
     End Class
 
     Public Class Grid
-        Public Property Enabled As Boolean = True
+        Friend Owner As Axis
+        Private _enabled As Boolean = True
+
+        Public Property Enabled As Boolean
+            Get
+                Return _enabled
+            End Get
+            Set(value As Boolean)
+                _enabled = value
+                Owner?.Changed()
+            End Set
+        End Property
         Public Property LineColor As Color = Color.Black
         Public Property LineDashStyle As ChartDashStyle = ChartDashStyle.Solid
         Public Property LineWidth As Integer = 1
@@ -161,12 +173,14 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             viewMin = Math.Min(viewStart, viewEnd)
             viewMax = Math.Max(viewStart, viewEnd)
             owner.Changed()
+            owner.ViewChanged()
         End Sub
 
         Public Sub ZoomReset()
             viewMin = Double.NaN
             viewMax = Double.NaN
             owner.Changed()
+            owner.ViewChanged()
         End Sub
     End Class
 
@@ -183,6 +197,8 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Friend Sub New(vertical As Boolean)
             IsVertical = vertical
             ScaleView = New AxisScaleView(Me)
+            MajorGrid.Owner = Me
+            MinorGrid.Owner = Me
         End Sub
 
         Public Property Title As String = ""
@@ -194,16 +210,53 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property IntervalAutoMode As IntervalAutoMode
         Public Property ScrollBar As New AxisScrollBar()
         Public ReadOnly Property ScaleView As AxisScaleView
+        Private _minimum As Double = Double.NaN
+        Private _maximum As Double = Double.NaN
+        Private _interval As Double
+
         ''' <summary>
         ''' NaN leaves the end to the data.
         ''' </summary>
-        Public Property Minimum As Double = Double.NaN
-        Public Property Maximum As Double = Double.NaN
+        Public Property Minimum As Double
+            Get
+                Return _minimum
+            End Get
+            Set(value As Double)
+                _minimum = value
+                Changed()
+            End Set
+        End Property
+
+        Public Property Maximum As Double
+            Get
+                Return _maximum
+            End Get
+            Set(value As Double)
+                _maximum = value
+                Changed()
+            End Set
+        End Property
+
         Public Property Interval As Double
+            Get
+                Return _interval
+            End Get
+            Set(value As Double)
+                _interval = value
+                Changed()
+            End Set
+        End Property
         Public Property IntervalType As DateTimeIntervalType = DateTimeIntervalType.Auto
 
         Friend Sub Changed()
             Chart?.Invalidate()
+        End Sub
+
+        ''' <summary>
+        ''' A change of the X view (a zoom or its reset) is told to the chart's listeners.
+        ''' </summary>
+        Friend Sub ViewChanged()
+            If Not IsVertical Then Chart?.OnAxisViewChanged()
         End Sub
 
         Public Function PixelPositionToValue(position As Double) As Double
@@ -221,7 +274,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
         ''' <summary>
         ''' Tick values across the view: every Interval (days for dates) where one is set, else
-        ''' five steps.
+        ''' five steps; a view that holds fewer than two gets its two ends.
         ''' </summary>
         Friend Function Ticks(interval As Double) As List(Of Double)
             Dim low = ScaleView.ViewMinimum, high = ScaleView.ViewMaximum
@@ -233,6 +286,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 result.Add(v)
                 v += interval
             End While
+            If result.Count < 2 Then Return New List(Of Double) From {low, high}
             Return result
         End Function
 
@@ -240,6 +294,10 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             If isDate Then Return DateTime.FromOADate(value).ToString(If(LabelStyle.Format = "", "dd/MM HH:mm", LabelStyle.Format))
             Return value.ToString(If(LabelStyle.Format = "", "0.##", LabelStyle.Format))
         End Function
+    End Class
+
+    Public Class ViewEventArgs
+        Inherits EventArgs
     End Class
 
     Public Class ChartArea
@@ -363,6 +421,12 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property BorderlineColor As Color = Color.Empty
         Public Property BorderlineWidth As Integer = 1
         Public Property BorderlineDashStyle As ChartDashStyle = ChartDashStyle.NotSet
+
+        Public Event AxisViewChanged As EventHandler(Of ViewEventArgs)
+
+        Friend Sub OnAxisViewChanged()
+            RaiseEvent AxisViewChanged(Me, New ViewEventArgs())
+        End Sub
 
         Public Sub New()
             DoubleBuffered = True
@@ -545,8 +609,13 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         ''' </summary>
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
-            If e.Button = MouseButtons.Left AndAlso ChartAreas.Count > 0 AndAlso ChartAreas(0).CursorX.IsUserSelectionEnabled AndAlso UpdateLayout().Contains(e.Location) Then
-                selectionStart = e.X
+            ' Mono hands a press on a disabled child (such as a crosshair line) to the chart in the
+            ' child's coordinates; the pointer tells where it was.
+            Dim pointer = PointToClient(MousePosition)
+            Dim child = GetChildAtPoint(pointer)
+            Dim at = If(child IsNot Nothing AndAlso child.Visible AndAlso Not child.Enabled, pointer, e.Location)
+            If e.Button = MouseButtons.Left AndAlso ChartAreas.Count > 0 AndAlso ChartAreas(0).CursorX.IsUserSelectionEnabled AndAlso UpdateLayout().Contains(at) Then
+                selectionStart = at.X
             End If
         End Sub
 
