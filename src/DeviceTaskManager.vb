@@ -4,7 +4,8 @@ Imports System.Threading
 ''' One background polling loop per gateway. Every g_reftime seconds the loop reads each
 ''' parameter of each station on the gateway through a ModbusReader and files value * p_m + p_c
 ''' in TagDB under d_name.p_key, marking the tag BAD when the read fails. Station and gateway
-''' statuses (CONNECTED, READING, DISCONNECTED) go to DeviceDB and GatewayDB.
+''' statuses (CONNECTED, READING, DISCONNECTED) go to DeviceDB and GatewayDB. A loop whose gateway
+''' row is gone when it reconnects ends.
 ''' </summary>
 Public Module DeviceTaskManager
     Private ReadOnly pollers As New Dictionary(Of Integer, GatewayPoller)()
@@ -49,6 +50,7 @@ Public Module DeviceTaskManager
         Private ReadOnly wake As New AutoResetEvent(False)
         Private reconnectRequested As Boolean = True
         Private refreshRequested As Boolean = True
+        Private stopped As Boolean
         Private gatewayName As String
         Private refreshSeconds As Integer = 5
         Private tags As New DataTable()
@@ -76,6 +78,7 @@ Public Module DeviceTaskManager
                 Catch ex As Exception
                     Console.WriteLine($"Gateway {g_id} poll error: {ex.Message}")
                 End Try
+                If stopped Then Return
                 wake.WaitOne(TimeSpan.FromSeconds(Math.Max(refreshSeconds, 1)))
             Loop
         End Sub
@@ -84,7 +87,15 @@ Public Module DeviceTaskManager
             If reconnectRequested Then
                 reconnectRequested = False
                 Dim row = New Gsql().FetchById(g_id)
-                If row Is Nothing Then Return
+                If row Is Nothing Then
+                    ' The gateway was deleted: the loop ends and a new gateway may take its id.
+                    stopped = True
+                    reader.Disconnect()
+                    SyncLock lockObj
+                        pollers.Remove(g_id)
+                    End SyncLock
+                    Return
+                End If
                 gatewayName = row("g_name").ToString().Trim()
                 reader.ipAddress = row("g_ip").ToString().Trim()
                 reader.port = CInt(row("g_port"))

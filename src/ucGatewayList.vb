@@ -18,7 +18,15 @@ Public Class ucGatewayList
         Return New Pgateway With {.g_id = CShort(id), .IsCopy = isCopy}
     End Function
 
+    ''' <summary>
+    ''' A deleted gateway leaves GatewayDB and its poller, asked to reconnect, finds its row gone
+    ''' and stops.
+    ''' </summary>
     Protected Overrides Function DeleteRow(id As Integer) As Boolean
-        Return New Gsql().Delete(id)
+        Dim gateway = New Gsql().FetchById(id)
+        If Not New Gsql().Delete(id) Then Return False
+        GatewayDB.DeleteGate(gateway("g_name").ToString().Trim())
+        DeviceTaskManager.RequestReconnect(id)
+        Return True
     End Function
 End Class

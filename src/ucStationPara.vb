@@ -18,7 +18,17 @@ Public Class ucStationPara
         Return New pParameter With {.p_id = CShort(id), .IsCopy = isCopy}
     End Function
 
+    ''' <summary>
+    ''' A deleted parameter's tag leaves TagDB on each station of its type, and their gateways'
+    ''' pollers read their stations again.
+    ''' </summary>
     Protected Overrides Function DeleteRow(id As Integer) As Boolean
-        Return New Psql().Delete(id)
+        Dim para = New Psql().FetchById(id)
+        If Not New Psql().Delete(id) Then Return False
+        For Each station As DataRow In New Ssql().FetchByDeviceTypeId(CLng(para("p_dt_id"))).Rows
+            TagDB.DeleteTag(station("d_name").ToString().Trim() & "." & para("p_key").ToString().Trim())
+            DeviceTaskManager.RequestRefresh(CInt(station("d_g_id")))
+        Next
+        Return True
     End Function
 End Class

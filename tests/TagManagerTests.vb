@@ -61,9 +61,13 @@ Public Class TagManagerTests
         Assert.Equal("GW-RENAMED", New Gsql().FetchById(g)("g_name"))
         Assert.NotNull(GatewayDB.GetGate("GW-RENAMED"))
 
+        ' The copy polls a device that this test plays at 127.0.0.2.
+        Dim device As New Net.Sockets.TcpListener(Net.IPAddress.Parse("127.0.0.2"), env.ModbusPort)
+        device.Start()
         Using New DialogDriver(Of Pgateway)(FillGateway("GW-COPY", "127.0.0.2"))
             Act(list, g, "Copy")
         End Using
+        Dim link = device.AcceptTcpClient()
         Dim grid = CType(GetPrivate(list, "Grid"), DataGridView)
         Assert.Equal(2, grid.Rows.Count)
 
@@ -79,6 +83,12 @@ Public Class TagManagerTests
             Act(list, CInt(grid.Rows(1).Cells("g_id").Value), "Delete")
         End Using
         Assert.Equal(1, grid.Rows.Count)
+        ' The deleted gateway leaves the live engine and its poller lets go of the device.
+        Assert.Null(GatewayDB.GetGate("GW-COPY"))
+        link.ReceiveTimeout = 5000
+        Assert.Equal(0, link.GetStream().Read(New Byte(0) {}, 0, 1))
+        link.Close()
+        device.Stop()
         list.FindForm().Close()
     End Sub
 
@@ -161,6 +171,13 @@ Public Class TagManagerTests
         End Using
         Assert.True(PumpUntil(Function() 88.0.Equals(TagDB.GetTagValue("ST5.STLFLOW"))))
         Assert.Equal(2, New Ssql().FetchByDeviceTypeId(dt).Rows.Count)
+
+        ' A deleted station's tags leave the live engine.
+        Using New DialogAnswerer(DialogResult.Yes)
+            Act(list, CInt(New Ssql().FetchAll().Rows(1)("d_id")), "Delete")
+        End Using
+        Assert.Null(TagDB.GetTag("ST5.STLFLOW"))
+        Assert.NotNull(TagDB.GetTag("ST4.STLFLOW"))
         list.FindForm().Close()
     End Sub
 
@@ -236,6 +253,8 @@ Public Class TagManagerTests
             Act(list, CInt(p("p_id")), "Delete")
         End Using
         Assert.Equal(0, New Psql().FetchBySystemPara(pt).Rows.Count)
+        Assert.Null(TagDB.GetTag("ST7.SPLLEVEL"))
+        Assert.Null(TagDB.GetTag("ST8.SPLLEVEL"))
         list.FindForm().Close()
     End Sub
 End Class
