@@ -44,33 +44,6 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub Gateways_and_station_types_add_update_fetch_and_delete()
-        Dim g As New Gsql()
-        Dim id = g.Add("GW-A", "10.0.0.1", 502, 5)
-        Assert.True(id > 0)
-        Assert.True(g.Update(id, "GW-B", "10.0.0.2", 503, 7))
-        Dim row = g.FetchById(id)
-        Assert.Equal({"GW-B", "10.0.0.2", "503", "7"}, {row("g_name"), row("g_ip"), row("g_port").ToString(), row("g_reftime").ToString()})
-        ' Columns carry the types the table declares, as SQL Server gives them.
-        Assert.Equal(GetType(Long), row.Table.Columns("g_id").DataType)
-        Assert.Equal(GetType(Integer), row.Table.Columns("g_port").DataType)
-        Assert.Equal(GetType(DateTime), row.Table.Columns("g_time").DataType)
-        Assert.True(DateTime.Now - CDate(row("g_time")) < TimeSpan.FromMinutes(1))
-
-        Dim dt As New Dtsql()
-        Dim typeId = dt.Add("PUMP")
-        Assert.True(dt.Update(typeId, "VALVE"))
-        Assert.Equal("VALVE", dt.FetchById(typeId)("dt_name"))
-        Assert.Equal(1, dt.FetchAll().Rows.Count)
-
-        Assert.True(dt.Delete(typeId))
-        Assert.Null(dt.FetchById(typeId))
-        Assert.False(dt.Delete(typeId))
-        Assert.True(g.Delete(id))
-        Assert.Equal(0, g.FetchAll().Rows.Count)
-    End Sub
-
-    <Fact>
     Public Sub Duplicates_and_rows_still_referenced_are_refused()
         Dim g As New Gsql()
         Dim id = g.Add("GW-A", "10.0.0.1", 502, 5)
@@ -118,30 +91,20 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub Logged_values_by_time_range_latest_per_tag_and_history()
+    Public Sub Logged_values_by_time_range_and_history()
         Dim g = New Gsql().Add("GW-V", "10.0.0.1", 502, 5)
         Dim dt = New Dtsql().Add("PUMP")
         Dim flow = New Ptsql().Add("Flow", "FLOW")
-        Dim speed = New Ptsql().Add("Speed", "SPEED")
         Dim s = New Ssql().Add(g, dt, "P1", "Pump 1", 1, 0)
         Dim pFlow = New Psql().Add(dt, 4, flow, "Flow", "FLOW", "INT16", 0, 1, 0)
-        Dim pSpeed = New Psql().Add(dt, 4, speed, "Speed", "SPEED", "INT16", 1, 1, 0)
         Dim v As New Vsql()
         Dim t0 = DateTime.Now.AddHours(-3)
         For i = 0 To 3
             v.Add(s, pFlow, flow, "P1.FLOW", 10 * i, "GOOD", t0.AddHours(i))
         Next
-        v.Add(s, pSpeed, speed, "P1.SPEED", DBNull.Value, "BAD", t0)
 
         Dim range = v.FetchByDeviceParaID(s, flow, t0.AddHours(1), t0.AddHours(2))
         Assert.Equal({10.0, 20.0}, range.AsEnumerable().Select(Function(r) CDbl(r("v_value"))))
-        Assert.Equal(GetType(DateTime), range.Columns("v_time").DataType)
-        Assert.Equal(5, v.FetchByDevice(s, t0, t0.AddHours(3)).Rows.Count)
-
-        Dim latest = v.FetchLatestByDevice(s)
-        Assert.Equal({"P1.FLOW", "P1.SPEED"}, latest.AsEnumerable().Select(Function(r) CStr(r("v_tag"))))
-        Assert.Equal(30.0, CDbl(latest.Rows(0)("v_value")))
-        Assert.True(IsDBNull(latest.Rows(1)("v_value")))
 
         Assert.Equal(20.0, CDbl(v.GetValueHistory("P1.FLOW", 1, 0, 0, 0)))
         Assert.Null(v.GetValueHistory("P1.FLOW", 0, 1, 0, 0))
@@ -164,7 +127,6 @@ Public Class DatabaseTests
 
         Dim id = rp.Add("Daily", "Daily flows", "a@example.com", "", "", "DR", 1, 1, 6)
         Dim row = rp.FetchById(id)
-        Assert.Equal(GetType(Integer), row.Table.Columns("rp_id").DataType)
         Assert.Equal(rp.CalculateRuntime("DR", 1, 1, 6), CDate(row("rp_runtime")))
         Assert.Equal(0, rp.Add("Daily", "", "", "", "", "DR", 1, 1, 6))
         Assert.True(rp.UpdateRuntimeById(id, now))

@@ -129,6 +129,7 @@ Public Class RuntimeTests
 
     <Fact>
     Public Sub Start_shows_the_home_screen_with_live_values_and_an_input_writes_its_tag()
+        TagDB.DeleteTag("TODAY.DATETIME")
         Dim f = StartStation("RT1")
         Assert.NotNull(DeviceDB.GetDevice("RT1"))
         Assert.NotNull(GatewayDB.GetGate("GW-RT1"))
