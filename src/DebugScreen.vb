@@ -26,6 +26,10 @@ Public Class DebugScreen
 
     End Sub
 
+    Private Sub DebugScreen_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler RuntimeServices.NavigateRequested, AddressOf OnNavigateRequested
+    End Sub
+
     Private Async Sub OnNavigateRequested(screenName As String)
         ' A request that arrives while another screen is loading is dropped, not queued.
         If _isNavigating Then Return
@@ -50,12 +54,14 @@ Public Class DebugScreen
 
         Me.Cursor = Cursors.WaitCursor
 
-        ' Parsing runs off the UI thread, and the await resumes on it before RC is touched.
-        Dim s As ScadaScreen = Await Task.Run(Function() ScadaFileHelper.LoadScreen(s_screenName))
+        Try
+            ' Parsing runs off the UI thread, and the await resumes on it before RC is touched.
+            Dim s As ScadaScreen = Await Task.Run(Function() ScadaFileHelper.LoadScreen(s_screenName))
 
-        Await RC.LoadScreenAsync(s)
-
-        Me.Cursor = Cursors.Default
+            Await RC.LoadScreenAsync(s)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
         Debug.WriteLine("═══ Runtime READY ═══")
 
     End Function

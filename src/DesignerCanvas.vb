@@ -146,7 +146,7 @@ Public Class DesignerCanvas
                 SelectedObject = Nothing
             End If
 
-            If hitObject IsNot Nothing Then
+            If hitObject IsNot Nothing AndAlso CurrentMode = ToolMode.None Then
                 ' Handle multi selection with CTRL key
                 If (Control.ModifierKeys And Keys.Control) = Keys.Control Then
                     If SelectedObjects.Contains(hitObject) Then
@@ -216,6 +216,7 @@ Public Class DesignerCanvas
             Dim pt As Point = ScreenToCanvas(e.Location)
 
             ' Resize cursor when hovering over handles
+            Cursor = Cursors.Default
             If SelectedObject IsNot Nothing Then
                 Dim [handles] As List(Of Rectangle) = GetResizeHandles(SelectedObject)
                 For i As Integer = 0 To [handles].Count - 1
@@ -228,11 +229,10 @@ Public Class DesignerCanvas
                             Case 2 : Cursor = Cursors.SizeNS
                             Case 3 : Cursor = Cursors.SizeWE
                         End Select
-                        Return
+                        Exit For
                     End If
                 Next
             End If
-            Cursor = Cursors.Default
 
             ' Move objects when mouse is dragged over them in a move handle area
             If IsMoving AndAlso SelectedObjects.Count > 0 AndAlso Not IsResizing Then
@@ -621,7 +621,7 @@ Public Class DesignerCanvas
             ' The 20 px margin covers the move symbol, which sits 16 px outside the top-left
             ' corner, and the resize handles, which stick out 4 px.
             rect.Inflate(20, 20)
-            Me.Invalidate(rect)
+            Me.Invalidate(CanvasToScreen(rect))
         Catch ex As Exception
         End Try
     End Sub
@@ -642,7 +642,7 @@ Public Class DesignerCanvas
                 End If
             Next
             If Not r.IsEmpty Then
-                Me.Invalidate(r)
+                Me.Invalidate(CanvasToScreen(r))
             End If
         Catch ex As Exception
         End Try
@@ -716,8 +716,7 @@ Public Class DesignerCanvas
             If SelectedObjects Is Nothing OrElse SelectedObjects.Count = 0 Then Return
 
             For Each obj In SelectedObjects
-                obj.X += dx
-                obj.Y += dy
+                obj.Move(dx, dy)
             Next
 
             Invalidate()
@@ -743,7 +742,6 @@ Public Class DesignerCanvas
                     Return True
                 Case Keys.Delete
                     DeleteSelection()
-                    SaveSnapshot()
                     Return True
                 Case Keys.Control Or Keys.Z
                     Dim undoJson As String = UndoMgr.Undo()
@@ -1350,6 +1348,7 @@ Public Class DesignerCanvas
 
                 CurrentScreen.Objects.Add(copy)
                 SelectedObjects.Add(copy)
+                SelectedObject = copy
             Next
 
             SortObjectsByZOrder()
@@ -1408,8 +1407,10 @@ Public Class DesignerCanvas
             ' Find current zoom level index
             Dim currentIndex As Integer = Array.IndexOf(ZoomLevels, _zoomFactor)
 
-            ' Array.IndexOf needs an exact Single match, so only zooms set from ZoomLevels are
-            ' found. At the top level the zoom stays unchanged.
+            ' Array.IndexOf needs an exact Single match. A zoom not in the list, such as 0.6
+            ' after ZoomToFit, steps up from the largest level below it, to 0.75. At the top
+            ' level the zoom stays unchanged.
+            If currentIndex < 0 Then currentIndex = Array.FindLastIndex(ZoomLevels, Function(z) z < _zoomFactor)
             If currentIndex < ZoomLevels.Length - 1 Then
                 ZoomFactor = ZoomLevels(currentIndex + 1)
             End If

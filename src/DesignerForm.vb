@@ -275,6 +275,9 @@ Public Class DesignerForm
                 DCanvas.SaveSnapshot()
                 DCanvas.ZoomReset()
                 UpdateZoomDisplay()
+                DCanvas.SelectedObject = Nothing
+                DCanvas.SelectedObjects.Clear()
+                propShape.SelectedObject = Nothing
 
                 ' Update the canvas size to match the new screen
                 DCanvas.UpdateCanvasSize()
@@ -300,6 +303,7 @@ Public Class DesignerForm
                 Call SetStatus($"{DCanvas.CurrentScreen.Name.ToString}Screen Saved", True)
             End If
         Catch ex As Exception
+            Call SetStatus($"Error While Saving: {ex.Message}", False)
 
         End Try
     End Sub
@@ -313,6 +317,9 @@ Public Class DesignerForm
             DCanvas.CurrentScreen = New ScadaScreen With {.Name = newScreenName}
             DCanvas.UndoMgr = New UndoManager()
             DCanvas.SaveSnapshot()
+            DCanvas.SelectedObject = Nothing
+            DCanvas.SelectedObjects.Clear()
+            propShape.SelectedObject = Nothing
 
             DCanvas.ZoomReset()
             UpdateZoomDisplay()

@@ -22,11 +22,12 @@ Public Class FontEditor
             Return value
         End If
 
-        Dim fontDialog As New FontDialog()
-        fontDialog.Font = CType(value, Font)
-        If fontDialog.ShowDialog() = DialogResult.OK Then
-            Return fontDialog.Font
-        End If
+        Using fontDialog As New FontDialog()
+            fontDialog.Font = CType(value, Font)
+            If fontDialog.ShowDialog() = DialogResult.OK Then
+                Return fontDialog.Font
+            End If
+        End Using
 
         ' Cancelling the dialog keeps the original font.
         Return value
