@@ -72,7 +72,8 @@ Public Class GradientPanel
                 mode = LinearGradientMode.Vertical
         End Select
 
-        ' The brush is disposed after every paint.
+        ' The brush is disposed after every paint. A panel with no area has nothing to paint.
+        If Me.ClientRectangle.Width = 0 OrElse Me.ClientRectangle.Height = 0 Then Return
         Using brush As New LinearGradientBrush(
     Me.ClientRectangle, _startColor, _endColor, mode)
             e.Graphics.FillRectangle(brush, Me.ClientRectangle)

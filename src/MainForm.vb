@@ -16,25 +16,25 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The order of these calls is the order panels enter Me.Controls, and Windows Forms docks by
-    ''' that order, so changing it moves the banner, tab strip, sidebar and bottom bar relative to
-    ''' each other and to the Fill canvas.
+    ''' The order of these calls is the order panels enter Me.Controls, and Windows Forms docks
+    ''' from the last added to the first: the banner, sidebar, tab strip and bottom bar in turn,
+    ''' and the Fill canvas last, in the space they leave.
     ''' </summary>
     Private Sub SetupYokogawaInterface()
-        ' Create top banner with alarm strip and status info
-        CreateTopBanner()
-
-        ' Create left sidebar with icon buttons
-        CreateLeftSidebar()
-
-        ' Create tab navigation panel
-        CreateTabPanel()
-
         ' Create main graphics canvas
         CreateMainCanvas()
 
         ' Create bottom navigation
         CreateBottomNavigation()
+
+        ' Create tab navigation panel
+        CreateTabPanel()
+
+        ' Create left sidebar with icon buttons
+        CreateLeftSidebar()
+
+        ' Create top banner with alarm strip and status info
+        CreateTopBanner()
     End Sub
 
     Private Sub CreateTopBanner()
@@ -101,6 +101,8 @@ Partial Public Class MainForm
         iconToolbar.Dock = DockStyle.Fill
         iconToolbar.BackColor = Color.FromArgb(100, 130, 180)
         topBanner.Controls.Add(iconToolbar)
+        ' Docked last, so the toolbar fills what the alarm strip leaves.
+        iconToolbar.BringToFront()
 
         ' Add icon buttons
         Dim iconSize As Integer = 32

@@ -76,7 +76,7 @@ Public Class RunTime
     Private Sub RefreshGraphics()
         Try
             Dim group = ""
-            If rc.CurrentScreen.Name IsNot Nothing AndAlso rc.CurrentScreen.Name <> "" Then
+            If rc.CurrentScreen?.Name IsNot Nothing AndAlso rc.CurrentScreen.Name <> "" Then
                 group = rc.CurrentScreen.Name
             Else
                 group = AppSettingsManager.GetValue(Of String)("HomeScreen", "")
@@ -115,7 +115,7 @@ Public Class RunTime
             End If
 
         Catch ex As Exception
-
+            Console.WriteLine("Popup failed: " & ex.Message)
         End Try
     End Sub
 
@@ -190,6 +190,7 @@ Public Class RunTime
 
             Catch ex As Exception
                 Dim o As Exception = ex
+                Console.WriteLine($"Screen {screenName} failed to load: {o.Message}")
                 Me.Cursor = Cursors.Default
             End Try
 

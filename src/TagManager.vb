@@ -40,7 +40,9 @@ Public Class TagManager
     ''' stays absent, because GetTagValue gives Nothing and SetTag skips the missing name.
     ''' </summary>
     Public Sub SetTagQuality(tagName As String, quality As String)
-        SetTag(tagName, GetTagValue(tagName), quality)
+        SyncLock lockObj
+            SetTag(tagName, GetTagValue(tagName), quality)
+        End SyncLock
 
 
     End Sub
@@ -70,6 +72,7 @@ Public Class TagManager
         SyncLock lockObj
             If tags.ContainsKey(tagName) Then
                 tags.Remove(tagName)
+                _lastSnapshot.Remove(tagName)
                 Return True
             End If
             Return False

@@ -234,6 +234,7 @@ Public Class YTabControl
 
         hoveredTabIndex = -1
         hoveredCloseButtonIndex = -1
+        Me.Cursor = Cursors.Default
 
         For i As Integer = 0 To TabCount - 1
             Dim tabRect As Rectangle = GetTabRect(i)

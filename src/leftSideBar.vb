@@ -19,7 +19,7 @@ Public Class leftSideBar
                 graphicsForm.Activate()
             End If
         Catch ex As Exception
-
+            Console.WriteLine("Designer failed to open: " & ex.Message)
         End Try
     End Sub
 

@@ -127,6 +127,7 @@ Public Class pFpStation
                 datagrid_data.Rows.Add(rw)
             Next
         Catch ex As Exception
+            Console.WriteLine("Station values failed to load: " & ex.Message)
         End Try
     End Sub
 End Class
