@@ -264,6 +264,7 @@ Public Class GaugeObject
                            CSng(y - textSize.Height / 2))
             End Using
         Next
+        labelFont.Dispose()
     End Sub
 
     Private Sub DrawNeedle(g As Graphics, centerX As Integer, centerY As Integer, radius As Single)

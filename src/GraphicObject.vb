@@ -243,7 +243,10 @@ End Class
             .X = Me.X,
             .Y = Me.Y,
             .Width = Me.Width,
-            .Height = Me.Height
+            .Height = Me.Height,
+            .ZOrder = Me.ZOrder,
+            .ClickAction = Me.ClickAction,
+            .ClickTargetScreen = Me.ClickTargetScreen
         }
 
         For Each child In Me.Children

@@ -6,6 +6,7 @@ Public Class LazyGraphicObject
     Inherits GraphicObject
     Private _data As JObject
     Private _loaded As Boolean = False
+    Private _shape As GraphicObject
     ''' <summary>
     ''' Only the type and layout are read up front. Everything else stays in _data until
     ''' EnsureLoaded runs.
@@ -28,19 +29,22 @@ Public Class LazyGraphicObject
         Try
             If _loaded Then Return
             LoadExtra(_data)
+            _shape = ScadaFileHelper.LoadObject(_data)
             ' Set only after LoadExtra returns, so a load that throws is tried again on the
             ' next call.
             _loaded = True
         Catch ex As Exception
-
+            Debug.WriteLine($"Deferred object load failed: {ex.Message}")
         End Try
 
     End Sub
 
     Public Overrides Sub Draw(g As Drawing.Graphics)
         Try
-            ' Draw only triggers the deferred load; it paints nothing itself.
+            ' Draw triggers the deferred load, then paints the loaded shape where this object is.
             EnsureLoaded()
+            _shape.Move(X - _shape.X, Y - _shape.Y)
+            _shape.Draw(g)
         Catch ex As Exception
         End Try
     End Sub

@@ -325,7 +325,7 @@ Public Class RectangleObject
                 Return value <= maxVal
             End If
 
-            If rangeExpression.StartsWith("<") Then
+            If rangeExpression.StartsWith("<") AndAlso Not rangeExpression.StartsWith("<>") Then
                 Dim maxVal = CDbl(rangeExpression.Substring(1).Trim())
                 Return value < maxVal
             End If
@@ -337,16 +337,17 @@ Public Class RectangleObject
             End If
 
             ' "10-20" matches 10 through 20 inclusive. A leading minus makes the first split part
-            ' empty, so "-5-10" gives the parts "", "5" and "10" and matches -5 through 10. A bare
-            ' "-5" has only two parts and falls through to the exact match below. Expressions with
-            ' any other number of parts also fall through.
+            ' empty, so "-5-10" gives the parts "", "5" and "10" and matches -5 through 10, and
+            ' "-10--5" gives "", "10", "" and "5" and matches -10 through -5. A bare "-5" has only
+            ' two parts and falls through to the exact match below. Expressions with any other
+            ' number of parts also fall through.
             If rangeExpression.Contains("-") Then
                 Dim parts = rangeExpression.Split("-"c)
 
                 If rangeExpression.StartsWith("-") Then
                     If parts.Length >= 3 Then
                         Dim minVal = -CDbl(parts(1).Trim())
-                        Dim maxVal = CDbl(parts(2).Trim())
+                        Dim maxVal = If(parts.Length = 4 AndAlso parts(2).Trim() = "", -CDbl(parts(3).Trim()), CDbl(parts(2).Trim()))
                         Return value >= minVal AndAlso value <= maxVal
                     End If
                 Else

@@ -96,13 +96,12 @@ Public Class TextObject
 
         ' Draw text
         Dim fontColor = If(_currentTagQuality = "BAD", BadTagColor, TextColor)
-        Using br As New SolidBrush(fontColor)
-            ' The canvas always centres the text. TextAlign only affects the runtime controls.
-            g.DrawString(Text, TextFont, br, rect,
-                New StringFormat With {
+        Using br As New SolidBrush(fontColor), sf As New StringFormat With {
                     .Alignment = StringAlignment.Center,
                     .LineAlignment = StringAlignment.Center
-                })
+                }
+            ' The canvas always centres the text. TextAlign only affects the runtime controls.
+            g.DrawString(Text, TextFont, br, rect, sf)
         End Using
     End Sub
 
@@ -207,20 +206,21 @@ Public Class TextObject
 
         ' Enter tuţuna basýnca write yap, ses etme
         AddHandler txt.KeyDown, Sub(s, e)
-                                    ' A value is written on Enter and again when focus leaves,
-                                    ' so the same text can be written twice. SuppressKeyPress
+                                    ' A value is written on Enter, which also ends the edit,
+                                    ' so leaving the box does not write it again. SuppressKeyPress
                                     ' keeps the Enter key from reaching the box.
                                     If e.KeyCode = Keys.Enter Then
                                         WriteValueToTag(txt.Text)
+                                        txt.Modified = False
                                         e.SuppressKeyPress = True   ' ses etmesini engelle
                                     End If
                                 End Sub
 
         ' FOCUS LOST'ta da write yap
         AddHandler txt.LostFocus, Sub()
-                                      ' This write also happens when the text is unchanged,
-                                      ' including text that was just placed by UpdateTag.
-                                      WriteValueToTag(txt.Text)
+                                      ' Only text the operator edited is written; text placed
+                                      ' by UpdateTag is left alone.
+                                      If txt.Modified Then WriteValueToTag(txt.Text)
                                   End Sub
 
         Return txt
