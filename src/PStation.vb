@@ -56,6 +56,9 @@ Public Class pStation
                 btnAdd.ButtonText = "Add"
             End If
         Catch ex As Exception
+            MsgBox(ex.ToString)
+            ' A copy whose load failed is still saved as a new station, never over its source.
+            If IsCopy Then _s_id = 0 : btnAdd.ButtonText = "Add"
         End Try
     End Sub
 
@@ -102,7 +105,7 @@ Public Class pStation
                         Me.DialogResult = DialogResult.OK
                     End If
                 Else
-                    If S_sql.Update(_s_id, gateway_id, Cb_DeviceType.Get_dt_id, txtDeviceName.Text, txtDeviceDis.Text.Trim, CInt(txtAddress.Text), 0) Then
+                    If S_sql.Update(_s_id, gateway_id, Cb_DeviceType.Get_dt_id, txtDeviceName.Text.Trim, txtDeviceDis.Text.Trim, CInt(txtAddress.Text), 0) Then
                         If OldStationName.Trim <> txtDeviceName.Text.Trim Then
                             GlobalTags.DeviceDB.UpdateDevice(OldStationName, txtDeviceName.Text.Trim)
                             Dim TagList As New DataTable

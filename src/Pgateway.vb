@@ -25,9 +25,9 @@ End Property
 
 
                 Dim portNumberInt As Integer = CInt(txtPort.Text.Trim())
-                ' 99999 is the largest value the five-character port box can hold.
-                If portNumberInt < 1 OrElse portNumberInt > 99999 Then
-                    MessageBox.Show("Port Number must be between 1 and 99999.", "Invalid Port Number", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ' 65535 is the largest TCP port.
+                If portNumberInt < 1 OrElse portNumberInt > 65535 Then
+                    MessageBox.Show("Port Number must be between 1 and 65535.", "Invalid Port Number", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     txtPort.Focus()
                     Exit Sub
                 End If
@@ -69,7 +69,7 @@ End Property
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         End Try
 
 
@@ -97,7 +97,9 @@ End Property
 
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
+            ' A copy whose load failed is still saved as a new gateway, never over its source.
+            If IsCopy Then _g_id = 0 : btnAdd.ButtonText = "Add"
         End Try
     End Sub
 

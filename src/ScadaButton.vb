@@ -126,7 +126,7 @@ Public Class ScadaButton
             End Using
 
             ' Chữ màu xanh sáng, nếu nhấn thì nhích nhẹ xuống
-            Using textBrush As New SolidBrush(Color.LightGreen)
+            Using textBrush As New SolidBrush(Color.LightGreen), textFont As New Font("Segoe UI", 14, FontStyle.Bold)
                 Dim format As New StringFormat() With {
                 .Alignment = StringAlignment.Center,
                 .LineAlignment = StringAlignment.Center
@@ -135,7 +135,7 @@ Public Class ScadaButton
                 ' exactly 2 pixels.
                 Dim offsetY As Integer = If(_isPressed, 2, 0) ' Nếu nhấn thì nhích nhẹ xuống
                 Dim textRect As New Rectangle(0, offsetY, Width, Height)
-                e.Graphics.DrawString(_buttonText, New Font("Segoe UI", 14, FontStyle.Bold), textBrush, textRect, format)
+                e.Graphics.DrawString(_buttonText, textFont, textBrush, textRect, format)
             End Using
         Catch ex As Exception
 

@@ -35,6 +35,7 @@ Public Class pDeviceType
 
             End If
         Catch ex As Exception
+            MsgBox(ex.ToString)
         End Try
     End Sub
     Private Sub BtnCancel_Load(sender As Object, e As EventArgs) Handles btnCancel.Click
@@ -52,7 +53,7 @@ Public Class pDeviceType
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         End Try
     End Sub
 End Class

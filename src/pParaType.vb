@@ -30,6 +30,7 @@ Public Class pParaType
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.ToString)
         End Try
     End Sub
     Dim OldParaKey As String

@@ -54,7 +54,9 @@ Public Class pParameter
 
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
+            ' A copy whose load failed is still saved as a new parameter, never over its source.
+            If IsCopy Then _p_id = 0 : btnAdd.ButtonText = "Add"
         End Try
     End Sub
 
@@ -182,7 +184,7 @@ Public Class pParameter
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         End Try
     End Sub
 

@@ -167,9 +167,9 @@ Public Class txt_box
     End Sub
 
     Private Sub txt_box_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        ' Control characters such as Backspace always pass. Only typed characters reach this
-        ' filter; text set in code is not filtered.
-        If Char.IsControl(e.KeyChar) Then Return
+        ' Control characters such as Backspace pass, except in a Read_only box. Only typed
+        ' characters reach this filter; text set in code is not filtered.
+        If Char.IsControl(e.KeyChar) AndAlso mytype <> txttype.Read_only Then Return
 
         Select Case mytype
             Case txttype.Alphabate
@@ -219,7 +219,7 @@ Public Class txt_box
                 If e.KeyChar = "."c Then
                     ' Prevent leading dot, duplicate dot or more than 3 dots
                     e.Handled = SelectionStart = 0 OrElse
-                                Text.EndsWith(".") OrElse
+                                Text.Substring(0, SelectionStart).EndsWith(".") OrElse Text.Substring(SelectionStart).StartsWith(".") OrElse
                                 Text.Count(Function(c) c = "."c) >= 3
                 ElseIf Not Char.IsDigit(e.KeyChar) Then
                     e.Handled = True
