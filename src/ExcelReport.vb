@@ -78,8 +78,8 @@ Public Class ExcelReport
             ' An existing file is reopened rather than replaced, so values from earlier runs in
             ' the same period stay in it.
             If Not File.Exists(destinationPath) Then
-                ' If no template exists, this returns silently. Opening the workbook then fails,
-                ' and the path is still returned.
+                ' If no template exists, this throws, and so does the workbook's open or save
+                ' below, so no path is returned for a report that was not made.
                 CreateReportFromTemplate(ReportName, destinationPath)
             End If
 
@@ -100,11 +100,10 @@ Public Class ExcelReport
             End Using
 
         Catch ex As Exception
-
+            Console.WriteLine("Report " & ReportName & " failed: " & ex.Message)
+            Throw
         End Try
 
-        ' Errors are swallowed, so a path is returned even when the file could not be created or
-        ' filled.
         Return destinationPath
     End Function
 
@@ -131,7 +130,7 @@ Public Class ExcelReport
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -286,7 +285,7 @@ Public Class ExcelReport
             End If
 
             ' Write value
-            If IsNumeric(tagValue) Then
+            If IsNumeric(tagValue) AndAlso Not TypeOf tagValue Is Boolean Then
                 ' IsNumeric also accepts numeric strings, so those are stored as numbers.
                 Dim nullableNumber As Double? = Convert.ToDouble(tagValue)
                 cell.Value = nullableNumber

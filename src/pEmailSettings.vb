@@ -50,8 +50,8 @@ Public Class pEmailSettings
                 End If
 
                 Dim p As Integer
-                ' An empty or non-numeric port throws here, and the outer Catch ends the handler
-                ' with nothing saved and no message.
+                ' An empty or non-numeric port throws here, and the outer Catch shows the error
+                ' with nothing saved.
                 p = Integer.Parse(txtSmtpPort.Text.Trim)
                 If p < 1 Then
                     txtSmtpPort.Focus()
@@ -74,7 +74,7 @@ Public Class pEmailSettings
                 MessageBox.Show("SMTP Email Update successful.", "Success", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     Function AreEmailsValid(ByVal smtpEmail As String) As Boolean

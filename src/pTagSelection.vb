@@ -91,12 +91,10 @@ Public Class pTagSelection
 
     Private Sub ConfigureColumns() Handles dgvData.DataBindingComplete
         Try
-            ' Make all columns read-only except Select
+            ' Make all columns read-only, Select too: CellClick flips the checkbox, so the grid
+            ' must not flip it as well.
             For Each column As DataGridViewColumn In dgvData.Columns
-                ' Only the checkbox is editable. Every other column is display only.
-                If column.Name <> "Select" Then
-                    column.ReadOnly = True
-                End If
+                column.ReadOnly = True
             Next
 
             ' Hide columns not needed for display
@@ -152,7 +150,7 @@ Public Class pTagSelection
             For Each row As DataRow In _sourceDataTable.Rows
                 ' Counts over the whole source, so ticks hidden by an active search still count,
                 ' while Showing counts only the filtered rows.
-                If CBool(row("Select")) Then
+                If Not IsDBNull(row("Select")) AndAlso CBool(row("Select")) Then
                     selectedCount += 1
                 End If
             Next

@@ -248,6 +248,7 @@ Public Class ucDataTableView
 
                         lblInfo.Text = $"Selected {selectedTags.Rows.Count} tag(s)"
                     Else
+                        selectedTags = Nothing
                         lblInfo.Text = "No tags selected"
                     End If
                 End If
@@ -261,11 +262,10 @@ Public Class ucDataTableView
     ' Configure columns for selected tags display
     Private Sub ConfigureSelectedTagsColumns()
         Try
-            ' Make all columns read-only except "Select"
+            ' Make all columns read-only, "Select" too: CellClick flips the checkbox, so the grid
+            ' must not flip it as well.
             For Each column As DataGridViewColumn In dgvSelectedTags.Columns
-                If column.Name <> "Select" Then
-                    column.ReadOnly = True
-                End If
+                column.ReadOnly = True
             Next
 
             ' Hide unnecessary columns
@@ -528,11 +528,10 @@ Public Class ucDataTableView
             Next
 
         Catch ex As Exception
-
+            Throw
         End Try
 
-        ' Errors inside are swallowed, so a failure returns an empty or partly built table instead
-        ' of reaching the caller's error box.
+        ' Errors inside reach the caller's error box rather than an empty or partly built table.
         Return resultTable
     End Function
 
@@ -954,7 +953,7 @@ Public Class ucDataTableView
             If filePath.ToLower().EndsWith(".xlsx") Then
                 ' A name typed with .xlsx under "All Files" is renamed to .csv after writing, and
                 ' any existing .csv at that path is deleted first.
-                Dim csvPath As String = filePath.Replace(".xlsx", ".csv")
+                Dim csvPath As String = Path.ChangeExtension(filePath, ".csv")
                 If IO.File.Exists(csvPath) Then
                     IO.File.Delete(csvPath)
                 End If

@@ -937,7 +937,10 @@ Public Class ucTrendAdaptive
 
     Private Sub ShowCrosshairTooltip(crosshairData As List(Of CrosshairValueData), mousePos As Point)
         Try
-            ' Clear existing labels
+            ' Clear existing labels, disposing the old table and its rows
+            For Each oldControl As Control In crosshairPanel.Controls.Cast(Of Control)().ToList()
+                oldControl.Dispose()
+            Next
             crosshairPanel.Controls.Clear()
             crosshairLabels.Clear()
 
@@ -1240,11 +1243,10 @@ Public Class ucTrendAdaptive
 
     Private Sub ConfigureColumns()
         Try
-            ' Make other columns read-only
+            ' Make all columns read-only, Select too: CellClick flips the checkbox, so the grid
+            ' must not flip it as well.
             For Each column As DataGridViewColumn In dgvData.Columns
-                If column.Name <> "Select" Then
-                    column.ReadOnly = True
-                End If
+                column.ReadOnly = True
             Next
 
             ' Hide unwanted columns
