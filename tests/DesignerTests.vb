@@ -86,6 +86,17 @@ Public Class DesignerTests
         Assert.Equal(New Rectangle(10, 10, 60, 20), grp.GetBounds())
         Assert.Equal(New Point(0, 0), New Point(grp.Children(0).X, grp.Children(0).Y))
 
+        ' A pasted group keeps its click action.
+        grp.ClickAction = GraphicObject.ClickActionType.Navigation
+        grp.ClickTargetScreen = "Next"
+        canvas.HandleKey(Keys.Control Or Keys.C)
+        canvas.HandleKey(Keys.Control Or Keys.V)
+        Dim pasted = canvas.SelectedObjects.Single()
+        Assert.NotSame(grp, pasted)
+        Assert.Equal(GraphicObject.ClickActionType.Navigation, pasted.ClickAction)
+        Assert.Equal("Next", pasted.ClickTargetScreen)
+        canvas.HandleKey(Keys.Control Or Keys.Z)
+
         canvas.HandleKey(Keys.Control Or Keys.Z)
         Assert.Equal(3, canvas.CurrentScreen.Objects.Count)
         canvas.HandleKey(Keys.Control Or Keys.Y)
@@ -111,7 +122,10 @@ Public Class DesignerTests
         Assert.Equal(New Point(20, 20), New Point(rect.X, rect.Y))
 
         ' The right handle (index 3) straddles the middle of the right edge; its outer half counts.
+        ' A small drag that stays over the handle resizes too.
         CallPrivate(canvas, "OnMouseDown", Click(62, 30))
+        CallPrivate(canvas, "OnMouseMove", Click(63, 30))
+        Assert.Equal(43, rect.Width)
         CallPrivate(canvas, "OnMouseMove", Click(90, 30))
         CallPrivate(canvas, "OnMouseUp", Click(90, 30))
         Assert.Equal(70, rect.Width)
@@ -135,6 +149,21 @@ Public Class DesignerTests
 
         canvas.HandleKey(Keys.Delete)
         Assert.Equal({rect}, canvas.CurrentScreen.Objects)
+
+        ' An arrow key moves both ends of a line.
+        Dim line As New LineObject With {.X = 0, .Y = 100, .X2 = 40, .Y2 = 100}
+        canvas.CurrentScreen.Objects.Add(line)
+        canvas.SelectedObjects.Add(line)
+        canvas.HandleKey(Keys.Right)
+        Assert.Equal(New Point(41, 100), New Point(line.X2, line.Y2))
+
+        ' With a drawing tool, a drag that starts on an object draws a shape and leaves the object.
+        canvas.CurrentMode = DesignerCanvas.ToolMode.Rectangle
+        CallPrivate(canvas, "OnMouseDown", Click(40, 40))
+        CallPrivate(canvas, "OnMouseMove", Click(70, 60))
+        CallPrivate(canvas, "OnMouseUp", Click(70, 60))
+        Assert.Equal(New Point(31, 35), New Point(rect.X, rect.Y))
+        Assert.Contains(canvas.CurrentScreen.Objects, Function(o) TypeOf o Is RectangleObject AndAlso o.X = 40 AndAlso o.Width = 30)
     End Sub
 
     <Fact>
@@ -217,6 +246,13 @@ Public Class DesignerTests
         End Using
         Assert.False(File.Exists(Path.Combine(ScreensFolder, "RenamedScreen.json")))
         Assert.DoesNotContain("RenamedScreen", f.lstScreens.Items.Cast(Of String)())
+
+        ' A save that fails says so.
+        Directory.CreateDirectory(Path.Combine(ScreensFolder, "Unsavable.json"))
+        f.DCanvas.CurrentScreen = New ScadaScreen With {.Name = "Unsavable"}
+        CallPrivate(f, "TsbSave_Click", f, EventArgs.Empty)
+        Assert.StartsWith("Error While Saving", f.TSStatusLabel.Text)
+        Directory.Delete(Path.Combine(ScreensFolder, "Unsavable.json"))
         Dismiss(f)
     End Sub
 
@@ -233,6 +269,10 @@ Public Class DesignerTests
         Assert.Equal(200, f.DCanvas.Width)
         CallPrivate(f, "TsbZoomOut_Click", f, EventArgs.Empty)
         Assert.Equal(0.25F, f.DCanvas.ZoomFactor)
+        ' From a zoom between the levels, zoom in goes to the next level up.
+        f.DCanvas.ZoomTo(0.6F)
+        CallPrivate(f, "TsbZoomIn_Click", f, EventArgs.Empty)
+        Assert.Equal(0.75F, f.DCanvas.ZoomFactor)
         Dismiss(f)
     End Sub
 
@@ -266,6 +306,9 @@ Public Class DesignerTests
         CallPrivate(preview.RC, "OnMouseClick", Click(30, 30))
         Assert.True(PumpUntil(Function() preview.RC.CurrentScreen?.Name = "PreviewTarget"))
         preview.Close()
+        ' A closed preview no longer follows navigation.
+        RuntimeServices.RequestNavigation("PreviewStart")
+        Assert.False(PumpUntil(Function() preview.RC.CurrentScreen?.Name = "PreviewStart", 1))
         Dismiss(f)
     End Sub
 End Class

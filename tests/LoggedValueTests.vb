@@ -65,6 +65,9 @@ Public Class LoggedValueTests
     Private Shared Sub PickAllTags(pick As Action)
         Using New DialogDriver(Of pTagSelection)(Sub(d)
                                                      CallPrivate(d, "btnSelectAll_Click", d, EventArgs.Empty)
+                                                     ' Each click on a tick box flips it once, so two leave it ticked.
+                                                     ClickCell(d.dgvData, "Select", 0)
+                                                     ClickCell(d.dgvData, "Select", 0)
                                                      CallPrivate(d, "btnOK_Click", d, EventArgs.Empty)
                                                  End Sub)
             pick()
@@ -79,6 +82,9 @@ Public Class LoggedValueTests
         host.Controls.Add(view)
         host.Show()
         PickAllTags(Sub() CallPrivate(view, "btnSelectTags_Click", view, EventArgs.Empty))
+        ClickCell(view.dgvSelectedTags, "Select", 0)
+        ClickCell(view.dgvSelectedTags, "Select", 0)
+        Assert.True(CBool(CType(view.dgvSelectedTags.Rows(0).DataBoundItem, DataRowView)("Select")))
         view.dtFrom.Value = day
         view.ttFrom.Value = day.AddHours(10)
         view.dtTo.Value = day
@@ -122,6 +128,9 @@ Public Class LoggedValueTests
         host.Controls.Add(trend)
         host.Show()
         PickAllTags(Sub() CallPrivate(trend, "btnSelectTags_Click", trend, EventArgs.Empty))
+        ClickCell(trend.dgvData, "Select", 0)
+        ClickCell(trend.dgvData, "Select", 0)
+        Assert.True(CBool(CType(trend.dgvData.Rows(0).DataBoundItem, DataRowView)("Select")))
         trend.dtFrom.Value = day
         trend.ttFrom.Value = day.AddHours(9)
         trend.dtTo.Value = day

@@ -81,6 +81,12 @@ Public Class ReportMailTests
             Assert.False(New EE_Control().ExcelEmail(rp.FetchById(id), New HashSet(Of String)))
             Assert.Single(smtp.Messages)
             Assert.True(CDate(rp.FetchById(id)("rp_runtime")) > DateTime.Now)
+
+            ' A template that is not a workbook makes no report, and no mail goes out.
+            IO.File.WriteAllText(Path.Combine(ReportSampleLoc, "Broken.xlsx"), "not a workbook")
+            Dim broken = rp.Add("Broken", "", "ops@example.com", "", "", "HE", 1, 1, 0)
+            Assert.False(New EE_Control().ExcelEmail(rp.FetchById(broken), New HashSet(Of String)({"Broken.xlsx"})))
+            Assert.Single(smtp.Messages)
         End Using
     End Sub
 
@@ -135,6 +141,16 @@ Public Class ReportMailTests
                 CType(GetPrivate(list, "ButtonBar"), FlowLayoutPanel).Controls.OfType(Of Button)().Single(Function(b) b.Text = "Email Settings").PerformClick()
             End Using
             Assert.NotEqual("not an address", AppSettingsManager.GetValue("SMTP_email", ""))
+            ' A port that is not a number is refused with a message.
+            Dim portMessages As Integer
+            Using New DialogDriver(Of pEmailSettings)(Sub(d)
+                                                           d.txtEmailID.Text = "plant@example.com"
+                                                           d.txtSmtpPort.Text = "-"
+                                                           portMessages = MessagesOnPress(d.btnAdd)
+                                                       End Sub)
+                CType(GetPrivate(list, "ButtonBar"), FlowLayoutPanel).Controls.OfType(Of Button)().Single(Function(b) b.Text = "Email Settings").PerformClick()
+            End Using
+            Assert.True(portMessages > 0)
             Using New DialogDriver(Of pEmailSettings)(Sub(d)
                                                            d.txtEmailID.Text = "plant@example.com"
                                                            d.txtSmtpServer.Text = "127.0.0.1"

@@ -101,9 +101,10 @@ Public Class RuntimeTests
         home.Objects.Add(OutputText(st & ".FLOW"))
         Dim rect As New RectangleObject With {.X = 10, .Y = 50, .FillColorTag = st & ".FLOW", .EnableColorMapping = True}
         rect.ColorMappings.Add(New ColorMapping With {.MatchType = ColorMapping.MatchTypeEnum.Range, .MatchValue = ">100", .Color = Color.Lime})
+        rect.ColorMappings.Add(New ColorMapping With {.MatchType = ColorMapping.MatchTypeEnum.Range, .MatchValue = "<>123.4", .Color = Color.Yellow})
         home.Objects.Add(rect)
         home.Objects.Add(New GaugeObject With {.X = 300, .Y = 10, .ValueTag = st & ".FLOW", .MaxValue = 500})
-        home.Objects.Add(New TextObject With {.RuntimeMode = TextObject.TextRuntimeMode.Input, .ValueTag = st & ".SETP", .X = 10, .Y = 120})
+        home.Objects.Add(New TextObject With {.RuntimeMode = TextObject.TextRuntimeMode.Input, .ValueTag = st & ".SETP", .FormatString = "{0:F1}", .X = 10, .Y = 120})
         home.Objects.Add(New RectangleObject With {.X = 10, .Y = 200, .Width = 50, .Height = 30, .ClickAction = GraphicObject.ClickActionType.Navigation, .ClickTargetScreen = "RtOther"})
         home.Objects.Add(New TextObject With {.Text = st, .X = 100, .Y = 200, .ClickAction = GraphicObject.ClickActionType.PopupOpen, .ClickTargetScreen = st})
         ScadaFileHelper.SaveScreen(home, ScreensFolder)
@@ -146,11 +147,18 @@ Public Class RuntimeTests
         env.SetRegisters("3 holding 0 50", "3 holding 1 5")
         DeviceTaskManager.RequestRefresh(CInt(New Gsql().FetchAll().Rows(0)("g_id")))
         Assert.True(PumpUntil(Function() label.Text = "5.0"))
+        Assert.True(PumpUntil(Function() rect.RuntimeFillColor.HasValue AndAlso rect.RuntimeFillColor.Value.ToArgb() = Color.Yellow.ToArgb()))
 
         Dim input = f.rc.Controls.OfType(Of TextBox)().Single()
         input.Text = "42"
         CallPrivate(input, "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Assert.Equal(42.0, TagDB.GetTagValue("RT1.SETP"))
+
+        ' A live value shown in the input is not written back when focus leaves it unedited.
+        TagDB.SetTag("RT1.SETP", 1.26)
+        Assert.True(PumpUntil(Function() input.Text = "1.3"))
+        CallPrivate(input, "OnLostFocus", EventArgs.Empty)
+        Assert.Equal(1.26, TagDB.GetTagValue("RT1.SETP"))
         f.Close()
     End Sub
 

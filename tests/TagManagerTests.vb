@@ -51,6 +51,19 @@ Public Class TagManagerTests
         Assert.Equal(g, GatewayDB.GetGate("GW-LIST").G_id)
         Assert.True(PumpUntil(Function() "CONNECTED".Equals(GatewayDB.GetGateValue("GW-LIST"))))
 
+        ' A port that is not a number is refused with a message.
+        Dim portMessages As Integer
+        Using New DialogDriver(Of Pgateway)(Sub(d)
+                                                 d.txtGateway.Text = "GW-BADPORT"
+                                                 d.txtIp.Text = "127.0.0.3"
+                                                 d.txtPort.Text = "-"
+                                                 d.txtRefresh.Text = "1"
+                                                 portMessages = MessagesOnPress(d.btnAdd)
+                                             End Sub)
+            Act(list, 0, "Add")
+        End Using
+        Assert.True(portMessages > 0)
+
         Using New DialogDriver(Of Pgateway)(Sub(d)
                                                  Assert.Equal("127.0.0.1", d.txtIp.Text)
                                                  d.txtGateway.Text = "GW-RENAMED"
@@ -249,6 +262,16 @@ Public Class TagManagerTests
             Act(list, CInt(p("p_id")), "Edit")
         End Using
         Assert.True(PumpUntil(Function() 600.0.Equals(TagDB.GetTagValue("ST7.SPLLEVEL"))))
+
+        ' An address that is not a number is refused with a message.
+        Dim addressMessages As Integer
+        Using New DialogDriver(Of pParameter)(Sub(d)
+                                                   d.txtRegAddres.Text = "-"
+                                                   addressMessages = MessagesOnPress(d.btnAdd)
+                                               End Sub)
+            Act(list, CInt(p("p_id")), "Edit")
+        End Using
+        Assert.True(addressMessages > 0)
         Using New DialogAnswerer(DialogResult.Yes)
             Act(list, CInt(p("p_id")), "Delete")
         End Using

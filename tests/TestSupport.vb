@@ -56,9 +56,30 @@ Public Module TestSupport
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Presses a dialog's button and returns how many modal windows were answered OK while it
+    ''' ran: none unless the press opened a message box.
+    ''' </summary>
+    Public Function MessagesOnPress(button As Control) As Integer
+        Using answerer As New DialogAnswerer(DialogResult.OK)
+            CallPrivate(button, "OnClick", EventArgs.Empty)
+            Return answerer.Answered
+        End Using
+    End Function
+
     Public Function Click(x As Integer, y As Integer) As MouseEventArgs
         Return New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
     End Function
+
+    ''' <summary>
+    ''' A left click on a grid cell as the mouse sends it: button down and up at its centre.
+    ''' </summary>
+    Public Sub ClickCell(grid As DataGridView, column As String, row As Integer)
+        Dim r = grid.GetCellDisplayRectangle(grid.Columns(column).Index, row, False)
+        Dim at As New IntPtr(((r.Y + r.Height \ 2) << 16) Or (r.X + r.Width \ 2))
+        CallPrivate(grid, "WndProc", Message.Create(grid.Handle, &H201, New IntPtr(1), at))
+        CallPrivate(grid, "WndProc", Message.Create(grid.Handle, &H202, IntPtr.Zero, at))
+    End Sub
 End Module
 
 ''' <summary>
