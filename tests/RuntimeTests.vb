@@ -45,11 +45,12 @@ Public Class RuntimeTests
         DeviceTaskManager.StartDeviceTask(g)
 
         ' 16800, 0 is the float 20.0 (times 2 plus 1); input register 65535 is INT16 -1 (times 10).
-        Assert.True(PumpUntil(Function() Tag("POLL1.LEVEL")?.Quality = "GOOD"))
+        ' LEVEL is read before TEMP, so the cycle is complete once TEMP is GOOD too.
+        Assert.True(PumpUntil(Function() Tag("POLL1.LEVEL")?.Quality = "GOOD" AndAlso Tag("POLL1.TEMP").Quality = "GOOD"))
         Assert.Equal(41.0, CDbl(Tag("POLL1.TEMP").Value))
         Assert.Equal(-10.0, CDbl(Tag("POLL1.LEVEL").Value))
-        Assert.True(PumpUntil(Function() "CONNECTED".Equals(GatewayDB.GetGateValue("GW-POLL"))))
-        Assert.Equal("CONNECTED", DeviceDB.GetDeviceValue("POLL1"))
+        ' Each poll sets both to READING first, so both are read in one wait.
+        Assert.True(PumpUntil(Function() "CONNECTED".Equals(GatewayDB.GetGateValue("GW-POLL")) AndAlso "CONNECTED".Equals(DeviceDB.GetDeviceValue("POLL1"))))
 
         slave.Kill()
         slave.WaitForExit()
@@ -146,7 +147,8 @@ Public Class RuntimeTests
         ' A changed register reaches the screen on the next poll.
         env.SetRegisters("3 holding 0 50", "3 holding 1 5")
         DeviceTaskManager.RequestRefresh(CInt(New Gsql().FetchAll().Rows(0)("g_id")))
-        Assert.True(PumpUntil(Function() label.Text = "5.0"))
+        ' The poll reads SETP after FLOW, so it ends before the input writes SETP.
+        Assert.True(PumpUntil(Function() label.Text = "5.0" AndAlso Tag("RT1.SETP").Timestamp >= Tag("RT1.FLOW").Timestamp))
         Assert.True(PumpUntil(Function() rect.RuntimeFillColor.HasValue AndAlso rect.RuntimeFillColor.Value.ToArgb() = Color.Yellow.ToArgb()))
 
         Dim input = f.rc.Controls.OfType(Of TextBox)().Single()
