@@ -9,7 +9,7 @@ Public Class DebugScreen
     ''' <summary>
     ''' Form load: register services, load the start screen, subscribe to navigation requests.
     ''' </summary>
-    Private Async Sub RunTime_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Async Sub DebugScreen_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ObjectFactory.RegisterDefaults()
 
         Dim targetScreen As String = If(
@@ -46,8 +46,7 @@ Public Class DebugScreen
     ''' JSON parsing runs on a background thread. Runtime setup runs on the UI thread.
     ''' </summary>
     Public Async Function LoadScreenAsync(screenName As String) As Task
-        Dim s_screenName = screenName
-        Dim screenPath As String = Path.Combine(SharedGlobals.ScreensFolder, s_screenName & ".json")
+        Dim screenPath As String = Path.Combine(SharedGlobals.ScreensFolder, screenName & ".json")
 
         ' A missing file returns without a message, and the current screen stays shown.
         If Not File.Exists(screenPath) Then Return
@@ -56,7 +55,7 @@ Public Class DebugScreen
 
         Try
             ' Parsing runs off the UI thread, and the await resumes on it before RC is touched.
-            Dim s As ScadaScreen = Await Task.Run(Function() ScadaFileHelper.LoadScreen(s_screenName))
+            Dim s As ScadaScreen = Await Task.Run(Function() ScadaFileHelper.LoadScreen(screenName))
 
             Await RC.LoadScreenAsync(s)
         Finally

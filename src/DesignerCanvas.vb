@@ -257,11 +257,11 @@ Public Class DesignerCanvas
             If IsResizing AndAlso SelectedObject IsNot Nothing Then
                 Dim p As Point = ScreenToCanvas(e.Location)
 
-                ' SPECIAL CASE: Resizing GroupObject
+                ' A group resizes its children itself
                 If TypeOf SelectedObject Is GroupObject Then
                     Dim g = DirectCast(SelectedObject, GroupObject)
 
-                    ' --- 1. Get Original States ---
+                    ' Bounds captured when the drag started
                     Dim originalOverall As Rectangle = g.OriginalGroupBounds
                     ' Only the dragged edge moves; the opposite edge of the original box stays
                     ' fixed. Example for handle 0 (top): original Y=100, Height=50 and mouse
@@ -280,7 +280,7 @@ Public Class DesignerCanvas
                     Dim dw As Integer = newOverall.Width - originalOverall.Width
                     Dim dh As Integer = newOverall.Height - originalOverall.Height
 
-                    ' --- 2. Iterate Children and Resize ---
+                    ' Resize each child from its captured bounds
                     For Each obj In g.Children
                         ' OriginalChildBounds is keyed by the child object itself. It holds
                         ' the bounds captured on mouse down, not the bounds after the last
@@ -331,7 +331,7 @@ Public Class DesignerCanvas
                     Return  ' Exit here to skip generic resize logic
                 End If
 
-                ' --- GENERIC OBJECT RESIZE (Rectangle, Circle, etc.) ---
+                ' Any other object (rectangle, circle, ...) resizes itself
                 SelectedObject.Resize(ResizeHandleIndex, p)
 
                 If SelectedObject.ParentGroup IsNot Nothing Then
@@ -477,9 +477,7 @@ Public Class DesignerCanvas
                 Return [handles]
             End If
 
-            Dim b As Rectangle = If(TypeOf obj Is GroupObject,
-                                    CType(obj, GroupObject).GetBounds(),
-                                    obj.GetBounds())
+            Dim b As Rectangle = obj.GetBounds()
 
             ' The handle order is fixed: 0 top, 1 left, 2 bottom, 3 right. ResizeHandleIndex,
             ' the cursor switch in OnMouseMove, the group resize switch and
@@ -569,9 +567,7 @@ Public Class DesignerCanvas
                 Return
             End If
 
-            Dim b As Rectangle = If(TypeOf obj Is GroupObject,
-                                    CType(obj, GroupObject).GetBounds(),
-                                    obj.GetBounds())
+            Dim b As Rectangle = obj.GetBounds()
 
             Dim top As New Rectangle(b.X + b.Width \ 2 - handleSize \ 2, b.Y - handleSize \ 2, handleSize, handleSize)
             Dim left As New Rectangle(b.X - handleSize \ 2, b.Y + b.Height \ 2 - handleSize \ 2, handleSize, handleSize)
@@ -591,7 +587,7 @@ Public Class DesignerCanvas
             g.FillRectangle(Brushes.White, right)
             g.DrawRectangle(Pens.Black, right)
 
-            '---- Move symbol ----
+            ' Move symbol
             Dim moveHandleSize As Integer = 14
             ' This geometry is mirrored by the move-handle hit test in OnMouseDown.
             Dim moveRect As New Rectangle(b.X - moveHandleSize - 2,
@@ -744,12 +740,10 @@ Public Class DesignerCanvas
                     DeleteSelection()
                     Return True
                 Case Keys.Control Or Keys.Z
-                    Dim undoJson As String = UndoMgr.Undo()
-                    LoadSnapshot(undoJson)
+                    LoadSnapshot(UndoMgr.Undo())
                     Return True
                 Case Keys.Control Or Keys.Y
-                    Dim redoJson As String = UndoMgr.Redo()
-                    LoadSnapshot(redoJson)
+                    LoadSnapshot(UndoMgr.Redo())
                     Return True
                 Case Keys.Control Or Keys.Shift Or Keys.F
                     bringFront()
@@ -889,7 +883,7 @@ Public Class DesignerCanvas
             grp.Width = overall.Width
             grp.Height = overall.Height
 
-            ' IMPORTANT: assign ZOrder for GroupObject
+            ' The group takes the highest ZOrder of its members
             grp.ZOrder = selected.Max(Function(o) o.ZOrder)
 
             ' Add selected objects to group
@@ -1590,26 +1584,23 @@ Public Class DesignerCanvas
         ' Dividing by the zoom and rounding gives canvas coordinates. Example: screen x=100 at
         ' zoom 1.5 is 66.67, which becomes 67. CInt rounds exact halves to the nearest even
         ' number.
-        Dim canvasPoint = New Point(
+        Return New Point(
         CInt(screenPoint.X / _zoomFactor),
         CInt(screenPoint.Y / _zoomFactor))
-        Return canvasPoint
     End Function
 
     Private Function ScreenToCanvas(screenRect As Rectangle) As Rectangle
-        Dim canvasRect = New Rectangle(
+        Return New Rectangle(
         CInt(screenRect.X / _zoomFactor),
         CInt(screenRect.Y / _zoomFactor),
         CInt(screenRect.Width / _zoomFactor),
         CInt(screenRect.Height / _zoomFactor))
-        Return canvasRect
     End Function
 
     Private Function CanvasToScreen(canvasPoint As Point) As Point
-        Dim screenPoint = New Point(
+        Return New Point(
         CInt(canvasPoint.X * _zoomFactor),
         CInt(canvasPoint.Y * _zoomFactor))
-        Return screenPoint
     End Function
 
     ''' <summary>
@@ -1617,12 +1608,11 @@ Public Class DesignerCanvas
     ''' from the scaled right edge minus the scaled left.
     ''' </summary>
     Private Function CanvasToScreen(canvasRect As Rectangle) As Rectangle
-        Dim screenRect = New Rectangle(
+        Return New Rectangle(
         CInt(canvasRect.X * _zoomFactor),
         CInt(canvasRect.Y * _zoomFactor),
         CInt(canvasRect.Width * _zoomFactor),
         CInt(canvasRect.Height * _zoomFactor))
-        Return screenRect
     End Function
 #End Region
 

@@ -212,8 +212,8 @@ Public Class DesignerForm
         Try
             If lstToolbox.SelectedItem Is Nothing Then Return
 
-            Dim selectedObj As String = lstToolbox.SelectedItem.ToString()
-            Dim newObject = ObjectFactory.Create(selectedObj)
+            Dim selectedType As String = lstToolbox.SelectedItem.ToString()
+            Dim newObject = ObjectFactory.Create(selectedType)
 
             If newObject IsNot Nothing Then
                 ' Set its new location to an offset near origin
@@ -227,7 +227,7 @@ Public Class DesignerForm
                 ' Redraw
                 DCanvas.Invalidate()
 
-                Call SetStatus(selectedObj.ToString & " Object Added", True)
+                Call SetStatus(selectedType & " Object Added", True)
             End If
 
         Catch ex As Exception
@@ -241,7 +241,7 @@ Public Class DesignerForm
 
             Dim selectedScreen As String = lstScreens.SelectedItem.ToString()
 
-            Dim searchPath As String = Path.Combine(SharedGlobals.ScreensFolder, $"{selectedScreen.ToString}.json")
+            Dim searchPath As String = Path.Combine(SharedGlobals.ScreensFolder, $"{selectedScreen}.json")
 
             If File.Exists(searchPath) Then
                 ' Try to load the screen
@@ -266,7 +266,7 @@ Public Class DesignerForm
                 DCanvas.Height = DCanvas.CurrentScreen.Height
                 DCanvas.Invalidate()
 
-                Call SetStatus($"{selectedScreen.ToString} Screen Opened", True)
+                Call SetStatus($"{selectedScreen} Screen Opened", True)
             Else
                 ' An unsaved blank screen with that name replaces the canvas; a file appears only
                 ' on the next save.
@@ -284,7 +284,7 @@ Public Class DesignerForm
 
                 DCanvas.Invalidate()
 
-                Call SetStatus($"{selectedScreen.ToString} Error Screen Doesn't Exist ", True)
+                Call SetStatus($"{selectedScreen} Error Screen Doesn't Exist ", True)
             End If
         Catch ex As Exception
 
@@ -300,7 +300,7 @@ Public Class DesignerForm
                     lstScreens.Items.Add(DCanvas.CurrentScreen.Name)
                 End If
 
-                Call SetStatus($"{DCanvas.CurrentScreen.Name.ToString}Screen Saved", True)
+                Call SetStatus($"{DCanvas.CurrentScreen.Name}Screen Saved", True)
             End If
         Catch ex As Exception
             Call SetStatus($"Error While Saving: {ex.Message}", False)
@@ -312,7 +312,7 @@ Public Class DesignerForm
         Try
             ' Starts at Screen1 and takes the first free name: with Screen1 and Screen2 on disk
             ' this returns Screen3.
-            Dim newScreenName As String = GetScreenNamer(0)
+            Dim newScreenName As String = GetFreeScreenName(0)
 
             DCanvas.CurrentScreen = New ScadaScreen With {.Name = newScreenName}
             DCanvas.UndoMgr = New UndoManager()
@@ -327,27 +327,27 @@ Public Class DesignerForm
             ' Update the canvas size to match the new screen
             DCanvas.UpdateCanvasSize()
 
-            ' Saved at once so the file exists and the next GetScreenNamer call skips this name.
+            ' Saved at once so the file exists and the next GetFreeScreenName call skips this name.
             ScadaFileHelper.SaveScreen(DCanvas.CurrentScreen, SharedGlobals.ScreensFolder)
             lstScreens.Items.Add(newScreenName)
 
             DCanvas.Invalidate()
 
-            Call SetStatus($"{newScreenName.ToString}Screen Created", True)
+            Call SetStatus($"{newScreenName}Screen Created", True)
         Catch ex As Exception
 
         End Try
     End Sub
 
-    Private Function GetScreenNamer(ByVal countId As Integer) As String
+    Private Function GetFreeScreenName(ByVal countId As Integer) As String
         Try
             Dim newScreenName As String = $"Screen{countId + 1}"
 
-            Dim searchPath As String = Path.Combine(SharedGlobals.ScreensFolder, $"{newScreenName.ToString}.json")
+            Dim searchPath As String = Path.Combine(SharedGlobals.ScreensFolder, $"{newScreenName}.json")
 
             If File.Exists(searchPath) Then
                 ' Recursion depth equals the number of consecutive existing names.
-                newScreenName = GetScreenNamer(countId + 1)
+                newScreenName = GetFreeScreenName(countId + 1)
             End If
             Return newScreenName
         Catch ex As Exception
@@ -359,8 +359,8 @@ Public Class DesignerForm
     Private Sub DesignerForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' Asked for every close reason; nothing is saved here.
-            Dim notusedResult As DialogResult = MessageBox.Show("Do you really want to close?", "Confirm Close", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            If notusedResult = DialogResult.No Then
+            Dim answer As DialogResult = MessageBox.Show("Do you really want to close?", "Confirm Close", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            If answer = DialogResult.No Then
                 e.Cancel = True
             End If
         Catch ex As Exception
@@ -374,7 +374,7 @@ Public Class DesignerForm
 
             Dim selectedScreen As String = lstScreens.SelectedItem.ToString()
 
-            Dim searchPath As String = Path.Combine(SharedGlobals.ScreensFolder, $"{selectedScreen.ToString}.json")
+            Dim searchPath As String = Path.Combine(SharedGlobals.ScreensFolder, $"{selectedScreen}.json")
 
             If File.Exists(searchPath) Then
                 DCanvas.CurrentScreen = ScadaFileHelper.LoadScreen(selectedScreen)
@@ -394,7 +394,7 @@ Public Class DesignerForm
 
                 DCanvas.Invalidate()
 
-                Call SetStatus($"{selectedScreen.ToString} Screen Opened", True)
+                Call SetStatus($"{selectedScreen} Screen Opened", True)
             End If
         Catch ex As Exception
 
@@ -424,7 +424,7 @@ Public Class DesignerForm
             lstScreens.SelectedItem = newName
             lstScreens_DoubleClick(lstScreens, EventArgs.Empty)
 
-            Call SetStatus($"{oldName.ToString} Screen Renamed to {newName.ToString}", True)
+            Call SetStatus($"{oldName} Screen Renamed to {newName}", True)
         Catch ex As Exception
 
         End Try
@@ -437,13 +437,13 @@ Public Class DesignerForm
             Dim screenName As String = lstScreens.SelectedItem.ToString()
 
             If MessageBox.Show($"Delete screen '{screenName}'?", "Confirm Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
-                Dim screenPath = Path.Combine(SharedGlobals.ScreensFolder, $"{lstScreens.SelectedItem.ToString}.json")
+                Dim screenPath = Path.Combine(SharedGlobals.ScreensFolder, $"{screenName}.json")
                 ' The canvas keeps the screen if it was open, and a later save writes its file
                 ' back.
                 If File.Exists(screenPath) Then File.Delete(screenPath)
                 PopulateScreenList()
 
-                Call SetStatus($"{screenName.ToString} Screen Deleted", True)
+                Call SetStatus($"{screenName} Screen Deleted", True)
             End If
         Catch ex As Exception
 
@@ -459,7 +459,7 @@ Public Class DesignerForm
             AppSettingsManager.SetValue("HomeScreen", selectedScreen)
             MessageBox.Show($"{selectedScreen} set as Home Screen.", "Home Screen", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-            Call SetStatus($"{selectedScreen.ToString} Screen Set As Default Home", True)
+            Call SetStatus($"{selectedScreen} Screen Set As Default Home", True)
         Catch ex As Exception
 
         End Try

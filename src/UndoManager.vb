@@ -13,10 +13,8 @@ Public Class UndoManager
     ' Method to undo the last operation
     Public Function Undo() As String
         If UndoStack.Count > 1 Then
-            ' Pop the current state from the undo stack
-            Dim currentState = UndoStack.Pop()
-            ' Push the current state onto the redo stack
-            RedoStack.Push(currentState)
+            ' Move the current state from the undo stack onto the redo stack
+            RedoStack.Push(UndoStack.Pop())
             ' Return the previous state from the undo stack
             Return UndoStack.Peek()
         End If
