@@ -38,7 +38,7 @@ Public Class CircleObject
 
     Public Overrides Sub Draw(g As Graphics)
         Dim r = New Rectangle(X, Y, Radius * 2, Radius * 2)
-        If FillGradientDir = FillGradientDirection.None then
+        If FillGradientDir = FillGradientDirection.None Then
             Using br As New SolidBrush(FillColor)
                 g.FillEllipse(br, r)
             End Using
@@ -52,9 +52,9 @@ Public Class CircleObject
                 Case FillGradientDirection.Diagonal
                     mode = LinearGradientMode.ForwardDiagonal
             End Select
-            Using gBr As LinearGradientBrush = New LinearGradientBrush(r,FillColor, FillGradientColor, mode)
+            Using gBr As LinearGradientBrush = New LinearGradientBrush(r, FillColor, FillGradientColor, mode)
                 g.FillEllipse(gBr, r)
-            End USing
+            End Using
         End If
         Using pen As New Pen(BorderColor, BorderThickness)
             g.DrawEllipse(pen, r)
@@ -92,8 +92,7 @@ Public Class CircleObject
     End Sub
 
     Public Overrides Function GetBounds() As Rectangle
-        Dim rect = New Rectangle(X, Y, Radius * 2, Radius * 2)
-        Return rect
+        Return New Rectangle(X, Y, Radius * 2, Radius * 2)
     End Function
 
     Public Overrides Function Clone() As GraphicObject

@@ -383,8 +383,7 @@ Public Class GaugeObject
         jo("ShowValue") = ShowValue
         jo("UnitLabel") = UnitLabel
         jo("DecimalPlaces") = DecimalPlaces
-        Dim fc = New FontConverter()
-        jo("ValueFont") = fc.ConvertToString(ValueFont)
+        jo("ValueFont") = New FontConverter().ConvertToString(ValueFont)
         jo("EnableColorZones") = EnableColorZones
 
         ' No ColorZones key is written when the list is empty. LoadExtra reads that as "no zones".
@@ -427,8 +426,7 @@ Public Class GaugeObject
         If tok("UnitLabel") IsNot Nothing Then UnitLabel = tok.Value(Of String)("UnitLabel")
         If tok("DecimalPlaces") IsNot Nothing Then DecimalPlaces = tok.Value(Of Integer)("DecimalPlaces")
         If tok("ValueFont") IsNot Nothing Then
-            Dim fc = New FontConverter()
-            ValueFont = CType(fc.ConvertFromString(CStr(tok("ValueFont"))), Font)
+            ValueFont = CType(New FontConverter().ConvertFromString(CStr(tok("ValueFont"))), Font)
         End If
         If tok("EnableColorZones") IsNot Nothing Then EnableColorZones = tok.Value(Of Boolean)("EnableColorZones")
 

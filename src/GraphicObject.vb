@@ -49,9 +49,7 @@ Imports System.Linq
         PopupOpen
     End Enum
     Public Overridable Function GetBounds() As Rectangle
-
-        Dim rec = New Rectangle(Me.X, Me.Y, Me.Width, Me.Height)
-        Return rec
+        Return New Rectangle(Me.X, Me.Y, Me.Width, Me.Height)
     End Function
     Public Overridable Sub Move(dx As Integer, dy As Integer)
         X += dx
@@ -168,18 +166,15 @@ End Class
             obj.X += Me.X
             obj.Y += Me.Y
             ' A line's second endpoint is relative too, so it needs the same offset.
-            If TypeOf (obj) Is LineObject Then
-                Dim currentObj = CType(obj, LineObject)
-                currentObj.X2 += Me.X
-                currentObj.Y2 += Me.Y
+            If TypeOf obj Is LineObject Then
+                Dim line = CType(obj, LineObject)
+                line.X2 += Me.X
+                line.Y2 += Me.Y
             End If
             ' The nested group is not returned itself. Only its leaf objects are, already
             ' shifted by both origins.
-            If TypeOf (obj) Is GroupObject Then
-
-                Dim currentObj = CType(obj, GroupObject)
-                Dim childObjects = currentObj.FlattenToIndividualObjects()
-                NewChildren.AddRange(childObjects)
+            If TypeOf obj Is GroupObject Then
+                NewChildren.AddRange(CType(obj, GroupObject).FlattenToIndividualObjects())
             Else
                 obj.ParentGroup = Nothing
                 NewChildren.Add(obj)
@@ -225,9 +220,7 @@ End Class
     End Function
 
     Public Overrides Function GetBounds() As Rectangle
-        Dim rect = New Rectangle(Me.X, Me.Y, Me.Width, Me.Height)
-
-        Return rect
+        Return New Rectangle(Me.X, Me.Y, Me.Width, Me.Height)
     End Function
 
     Public Overrides Sub Move(dx As Integer, dy As Integer)

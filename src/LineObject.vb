@@ -56,11 +56,6 @@ Public Class LineObject
         ' Geometry lives in X, Y, X2 and Y2, so Width and Height stay 0.
         Width = 0
         Height = 0
-        BorderColor = Color.Black
-        BorderThickness = 2
-        LineStyle = LineStyleEnum.Solid
-        ArrowStyle = ArrowStyleEnum.None
-        ArrowSize = 10
     End Sub
     Public Overrides Sub Draw(g As Graphics)
         Using p As New Pen(BorderColor, CSng(BorderThickness))
@@ -115,19 +110,16 @@ Public Class LineObject
         Dim angle As Double = Math.Atan2(toY - fromY, toX - fromX)
         Dim arrowAngle As Double = Math.PI / 6
 
-        Dim x1 As Integer = toX
-        Dim y1 As Integer = toY
-
         Dim arrowX2 As Double = toX - ArrowSize * Math.Cos(angle - arrowAngle)
         Dim arrowY2 As Double = toY - ArrowSize * Math.Sin(angle - arrowAngle)
 
-        Dim x3 As Double = toX - ArrowSize * Math.Cos(angle + arrowAngle)
-        Dim y3 As Double = toY - ArrowSize * Math.Sin(angle + arrowAngle)
+        Dim arrowX3 As Double = toX - ArrowSize * Math.Cos(angle + arrowAngle)
+        Dim arrowY3 As Double = toY - ArrowSize * Math.Sin(angle + arrowAngle)
 
         Dim points() As PointF = {
-            New PointF(x1, y1),
+            New PointF(toX, toY),
             New PointF(CSng(arrowX2), CSng(arrowY2)),
-            New PointF(CSng(x3), CSng(y3))
+            New PointF(CSng(arrowX3), CSng(arrowY3))
         }
 
         Using b As New SolidBrush(BorderColor)

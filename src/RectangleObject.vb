@@ -444,8 +444,7 @@ Public Class RectangleObject
     End Function
 
     Public Overrides Function GetBounds() As Rectangle
-        Dim bounds As New Rectangle(X, Y, Width, Height)
-        Return bounds
+        Return New Rectangle(X, Y, Width, Height)
     End Function
 
 #End Region

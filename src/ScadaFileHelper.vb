@@ -21,10 +21,8 @@ Public Class ScadaFileHelper
     Public Shared Sub SaveScreen(screen As ScadaScreen, folder As String)
         If Not Directory.Exists(folder) Then Directory.CreateDirectory(folder)
 
-        Dim root As JObject = MakeScreenJson(screen)
-
         Dim filePath = Path.Combine(folder, screen.Name & ".json")
-        File.WriteAllText(filePath, root.ToString(Formatting.None))
+        File.WriteAllText(filePath, MakeScreenJson(screen).ToString(Formatting.None))
     End Sub
 
     Private Shared Function MakeScreenJson(screen As ScadaScreen) As JObject
@@ -34,7 +32,7 @@ Public Class ScadaFileHelper
         For Each obj In screen.Objects
             jArr.Add(SerializeObject(obj))
         Next
-        Dim root As New JObject From {
+        Return New JObject From {
              {"Name", screen.Name},
              {"Width", screen.Width},
              {"Height", screen.Height},
@@ -45,7 +43,6 @@ Public Class ScadaFileHelper
              {"BackgroundImagePath", screen.BackgroundImagePath},
              {"Objects", jArr}
          }
-        Return root
     End Function
 
     Public Shared Function SerializeObject(obj As GraphicObject) As JObject
@@ -83,11 +80,7 @@ Public Class ScadaFileHelper
             Return New ScadaScreen
         End If
 
-        Dim json = File.ReadAllText(filePath)
-        Dim root = JObject.Parse(json)
-
-        Dim scr As ScadaScreen = LoadScreenFromJson(root)
-        Return scr
+        Return LoadScreenFromJson(JObject.Parse(File.ReadAllText(filePath)))
     End Function
     Private Shared Function LoadScreenFromJson(root As JObject) As ScadaScreen
         Dim scr As New ScadaScreen With {.Objects = New List(Of GraphicObject)}
@@ -166,13 +159,11 @@ Public Class ScadaFileHelper
         Return MakeScreenJson(screen).ToString(Formatting.None)
     End Function
     Public Shared Function LoadSnapshot(json As String) As ScadaScreen
-        Dim root = JObject.Parse(json)
-        Return LoadScreenFromJson(root)
+        Return LoadScreenFromJson(JObject.Parse(json))
     End Function
 
     Private Shared Function CloneScreen(original As ScadaScreen) As ScadaScreen
-        Dim snapshot = MakeSnapshot(original)
-        Return LoadSnapshot(snapshot)
+        Return LoadSnapshot(MakeSnapshot(original))
     End Function
 
     Public Shared Sub ClearCache()
