@@ -8,7 +8,7 @@ Public Class CreateTable
     Public Function EnsureDbExists(FileExist As Boolean) As Boolean
         Try
 
-            ' Step 1: Check if database already registered in SQL
+            ' Check if database already registered in SQL
             Dim dbExists As Boolean = False
             ' This runs against master because the application database may not exist or be
             ' attached yet.
@@ -22,7 +22,7 @@ Public Class CreateTable
                     dbExists = Convert.ToInt32(cmd.ExecuteScalar()) = 1
                 End Using
             End Using
-            ' Step 2: If not registered AND file doesn't exist — create fresh
+            ' If not registered AND file doesn't exist — create fresh
             If Not dbExists And Not FileExist Then
                 Using connMaster As New SqlConnection(DbMasConStg)
                     connMaster.Open()
@@ -39,7 +39,7 @@ Public Class CreateTable
                 End Using
             End If
 
-            ' Step 3: If not registered BUT file exists — attach it
+            ' If not registered BUT file exists — attach it
             If Not dbExists And FileExist Then
                 Using connMaster As New SqlConnection(DbMasConStg)
                     connMaster.Open()
@@ -74,14 +74,14 @@ Public Class CreateTable
 
             Using conn As New SqlConnection(DbAppConStg)
                 conn.Open()
-                ' 1. check ว่า gtable มีใน database แล้วหรือยัง
+                ' check ว่า gtable มีใน database แล้วหรือยัง
                 Dim exists As Boolean = False
                 Using cmd As New SqlCommand(
                 "SELECT CASE WHEN OBJECT_ID('dbo.gtable', 'U') IS NOT NULL THEN 1 ELSE 0 END", conn)
                     exists = Convert.ToInt32(cmd.ExecuteScalar()) = 1
                 End Using
 
-                ' 2. ถ้ายังไม่มี → สร้าง table
+                ' ถ้ายังไม่มี → สร้าง table
                 If Not exists Then
                     ' VARCHAR(45) fits the longest text form of an IPv6 address. g_ip and g_name
                     ' are each unique, so no two gateways can share either one.
@@ -116,14 +116,14 @@ Public Class CreateTable
 
             Using conn As New SqlConnection(DbAppConStg)
                 conn.Open()
-                ' 1. check ว่า dtTable มีใน database แล้วหรือยัง
+                ' check ว่า dtTable มีใน database แล้วหรือยัง
                 Dim exists As Boolean = False
                 Using cmd As New SqlCommand(
                 "SELECT CASE WHEN OBJECT_ID('dbo.dttable', 'U') IS NOT NULL THEN 1 ELSE 0 END", conn)
                     exists = Convert.ToInt32(cmd.ExecuteScalar()) = 1
                 End Using
 
-                ' 2. ถ้ายังไม่มี → สร้าง table
+                ' ถ้ายังไม่มี → สร้าง table
                 If Not exists Then
                     Dim sql As String =
                         "CREATE TABLE dbo.dttable (" &
@@ -147,14 +147,14 @@ Public Class CreateTable
 
             Using conn As New SqlConnection(DbAppConStg)
                 conn.Open()
-                ' 1. check ว่า dtable มีใน database แล้วหรือยัง
+                ' check ว่า dtable มีใน database แล้วหรือยัง
                 Dim exists As Boolean = False
                 Using cmd As New SqlCommand(
                 "SELECT CASE WHEN OBJECT_ID('dbo.dtable', 'U') IS NOT NULL THEN 1 ELSE 0 END", conn)
                     exists = Convert.ToInt32(cmd.ExecuteScalar()) = 1
                 End Using
 
-                ' 2. ถ้ายังไม่มี → สร้าง table
+                ' ถ้ายังไม่มี → สร้าง table
                 If Not exists Then
                     ' Both foreign keys need gtable and dttable to exist first. d_name is unique
                     ' across all gateways, not per gateway.
@@ -194,14 +194,14 @@ Public Class CreateTable
                 conn.Open()
 
 
-                ' 1. check ว่า pttable มีใน database แล้วหรือยัง
+                ' check ว่า pttable มีใน database แล้วหรือยัง
                 Dim exists As Boolean = False
                 Using cmd As New SqlCommand(
                 "SELECT CASE WHEN OBJECT_ID('dbo.pttable', 'U') IS NOT NULL THEN 1 ELSE 0 END", conn)
                     exists = Convert.ToInt32(cmd.ExecuteScalar()) = 1
                 End Using
 
-                ' 2. ถ้ายังไม่มี → สร้าง table
+                ' ถ้ายังไม่มี → สร้าง table
                 If Not exists Then
                     ' pt_key and pt_name are each unique on their own.
                     Dim sql As String =
@@ -229,14 +229,14 @@ Public Class CreateTable
 
             Using conn As New SqlConnection(DbAppConStg)
                 conn.Open()
-                ' 1. check ว่า ptable มีใน database แล้วหรือยัง
+                ' check ว่า ptable มีใน database แล้วหรือยัง
                 Dim exists As Boolean = False
                 Using cmd As New SqlCommand(
                 "SELECT CASE WHEN OBJECT_ID('dbo.ptable', 'U') IS NOT NULL THEN 1 ELSE 0 END", conn)
                     exists = Convert.ToInt32(cmd.ExecuteScalar()) = 1
                 End Using
 
-                ' 2. ถ้ายังไม่มี → สร้าง table
+                ' ถ้ายังไม่มี → สร้าง table
                 If Not exists Then
                     ' The unique pair (p_dt_id, p_key) lets the same key appear under different
                     ' device types, but only once within one type. This table needs dttable and
@@ -274,14 +274,14 @@ Public Class CreateTable
 
             Using conn As New SqlConnection(DbAppConStg)
                 conn.Open()
-            ' 1. check ว่า vtable มีใน database แล้วหรือยัง
+            ' check ว่า vtable มีใน database แล้วหรือยัง
             Dim exists As Boolean = False
                 Using cmdCheck As New SqlCommand(
                 "SELECT CASE WHEN OBJECT_ID('dbo.vtable', 'U') IS NOT NULL THEN 1 ELSE 0 END", conn)
                     exists = Convert.ToInt32(cmdCheck.ExecuteScalar()) = 1
                 End Using
 
-            ' 2. ถ้ายังไม่มี → สร้าง table
+            ' ถ้ายังไม่มี → สร้าง table
             If Not exists Then
                 ' This table references dtable, ptable and pttable, so all three must exist first.
                 ' v_value may be NULL, and v_quality is 'GOOD' unless given.
@@ -304,7 +304,7 @@ Public Class CreateTable
                 End Using
             End If
 
-            ' 3. สร้าง indexes
+            ' สร้าง indexes
             ' Index 1: v_d_id + v_pt_id + v_time
             Dim idx1Exists As Boolean = False
                 ' The index checks run even when the table already existed, so an existing vtable
@@ -362,14 +362,14 @@ Public Class CreateTable
 
             Using conn As New SqlConnection(DbAppConStg)
                 conn.Open()
-                ' 1. check ว่า rptable มีใน database แล้วหรือยัง
+                ' check ว่า rptable มีใน database แล้วหรือยัง
                 Dim exists As Boolean = False
                 Using cmd As New SqlCommand(
                 "SELECT CASE WHEN OBJECT_ID('dbo.rptable', 'U') IS NOT NULL THEN 1 ELSE 0 END", conn)
                     exists = Convert.ToInt32(cmd.ExecuteScalar()) = 1
                 End Using
 
-                ' 2. ถ้ายังไม่มี → สร้าง table
+                ' ถ้ายังไม่มี → สร้าง table
                 If Not exists Then
                     ' rp_id is INT, unlike the BIGINT ids elsewhere. rp_dis, rp_to, rp_cc and
                     ' rp_bc may be NULL. rp_runtime has no default and must be supplied on insert.

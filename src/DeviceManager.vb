@@ -1,5 +1,5 @@
 ''' <summary>
-''' Holds stations by name, with their poll status, under the same rules as GetManager: one lock
+''' Holds stations by name, with their poll status, under the same rules as GatewayManager: one lock
 ''' covers the stations and _lastSnapshot.
 ''' </summary>
 Public Class DeviceManager
@@ -69,7 +69,7 @@ Public Class DeviceManager
     End Function
 
     ''' <summary>
-    ''' As GetManager.GetChangedGates: the first call returns every station, later calls the ones
+    ''' As GatewayManager.GetChangedGates: the first call returns every station, later calls the ones
     ''' whose status changed since.
     ''' </summary>
     Public Function GetChangedDevices() As Dictionary(Of String, Object)

@@ -3,7 +3,7 @@
 ''' </summary>
 Public Module GlobalTags
     Public TagDB As New TagManager()
-    Public GatewayDB As New GetManager()
+    Public GatewayDB As New GatewayManager()
     Public DeviceDB As New DeviceManager()
 
     ''' <summary>

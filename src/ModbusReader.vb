@@ -146,7 +146,7 @@ Public Class ModbusReader
             ' Reinterprets the 16 bits as signed, e.g. &HFFFF gives -1. SINT16 decodes the same
             ' way.
             Case "INT16" : Return BitConverter.ToInt16(BitConverter.GetBytes(registers(0)), 0)
-            Case "UINT16" : Return CUShort(registers(0))
+            Case "UINT16" : Return registers(0)
             Case "SINT16" : Return BitConverter.ToInt16(BitConverter.GetBytes(registers(0)), 0)
                 'INT32 = 32bit int (2 registers)
             Case "INT32" : Return BitConverter.ToInt32(GetBytes(registers, swapWords:=False, swapBytes:=False, wordCount:=2), 0)

@@ -75,14 +75,14 @@ Public Class RunTime
     End Sub
     Private Sub RefreshGraphics()
         Try
-            Dim group = ""
+            Dim screenName = ""
             If rc.CurrentScreen?.Name IsNot Nothing AndAlso rc.CurrentScreen.Name <> "" Then
-                group = rc.CurrentScreen.Name
+                screenName = rc.CurrentScreen.Name
             Else
-                group = AppSettingsManager.GetValue(Of String)("HomeScreen", "")
+                screenName = AppSettingsManager.GetValue(Of String)("HomeScreen", "")
             End If
-            If group <> "" Then
-                OnNavigateRequested(group)
+            If screenName <> "" Then
+                OnNavigateRequested(screenName)
             End If
 
         Catch ex As Exception
@@ -92,19 +92,17 @@ Public Class RunTime
     Private Sub OnPopUpRequested(PopUpName As String)
         Try
             ' Devices are checked before gateways, so a name used by both opens the device pop-up.
-            Dim _device = DeviceDB.GetDevice(PopUpName.ToString.Trim())
-            If _device IsNot Nothing Then
-                Dim id = _device.S_id
+            Dim device = DeviceDB.GetDevice(PopUpName.Trim())
+            If device IsNot Nothing Then
                 Dim form As New pFpStation()
                 form.DeviceName = PopUpName
-                form.DeviceId = id
+                form.DeviceId = device.S_id
                 form.Owner = Me
                 form.TopMost = True
                 form.Show()
             Else
-                Dim _gate = GatewayDB.GetGate(PopUpName.ToString.Trim())
-                If _gate IsNot Nothing Then
-                    Dim id = _gate.G_id
+                Dim gate = GatewayDB.GetGate(PopUpName.Trim())
+                If gate IsNot Nothing Then
                     Dim form As New pFpStation()
                     form.DeviceName = PopUpName
                     form.Owner = Me
@@ -147,8 +145,7 @@ Public Class RunTime
 
 
         Catch ex As Exception
-            Dim o As Exception = ex
-            MessageBox.Show($"Critical startup error: {o.Message}", "Error",
+            MessageBox.Show($"Critical startup error: {ex.Message}", "Error",
                           MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
@@ -169,7 +166,6 @@ Public Class RunTime
             End Try
 
         Catch ex As Exception
-            Dim o As Exception = ex
         End Try
     End Sub
 
@@ -181,16 +177,15 @@ Public Class RunTime
             Try
                 Me.Cursor = Cursors.WaitCursor
 
-                ' 1. Load from JSON
+                ' Load from JSON
                 Dim newScreen As ScadaScreen = Await Task.Run(Function() ScadaFileHelper.LoadScreen(screenName))
-                ' 2. Load into canvas
+                ' Load into canvas
                 Await rc.LoadScreenAsync(newScreen)
                 Me.Cursor = Cursors.Default
                 Debug.WriteLine("═══ Runtime READY ═══")
 
             Catch ex As Exception
-                Dim o As Exception = ex
-                Console.WriteLine($"Screen {screenName} failed to load: {o.Message}")
+                Console.WriteLine($"Screen {screenName} failed to load: {ex.Message}")
                 Me.Cursor = Cursors.Default
             End Try
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Follows the same rules as GetManager: one lock covers both tags and _lastSnapshot, and names are
+''' Follows the same rules as GatewayManager: one lock covers both tags and _lastSnapshot, and names are
 ''' unique keys.
 ''' </summary>
 Public Class TagManager
@@ -110,7 +110,7 @@ Public Class TagManager
         End SyncLock
     End Function
 
-    ' 2) Dictionary لتخزين آخر لقطة لكل تاغ (value + quality)
+    ' Dictionary لتخزين آخر لقطة لكل تاغ (value + quality)
     Dim _lastSnapshot As New Dictionary(Of String, TagSnapshot)()
 
     ''' <summary>

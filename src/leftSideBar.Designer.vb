@@ -24,7 +24,7 @@ Partial Class leftSideBar
     Private Sub InitializeComponent()
         Me.LeftPanel = New Scada.GradientPanel()
         Me.BtnTag = New System.Windows.Forms.Button()
-        Me.BtnRefesh = New System.Windows.Forms.Button()
+        Me.BtnRefresh = New System.Windows.Forms.Button()
         Me.BtnGraphics = New System.Windows.Forms.Button()
         Me.LeftPanel.SuspendLayout()
         Me.SuspendLayout()
@@ -32,7 +32,7 @@ Partial Class leftSideBar
         'LeftPanel
         '
         Me.LeftPanel.Controls.Add(Me.BtnTag)
-        Me.LeftPanel.Controls.Add(Me.BtnRefesh)
+        Me.LeftPanel.Controls.Add(Me.BtnRefresh)
         Me.LeftPanel.Controls.Add(Me.BtnGraphics)
         Me.LeftPanel.Direction = Scada.GradientPanel.GradientDirection.Vertical
         Me.LeftPanel.Dock = System.Windows.Forms.DockStyle.Fill
@@ -55,17 +55,17 @@ Partial Class leftSideBar
         Me.BtnTag.TabIndex = 2
         Me.BtnTag.UseVisualStyleBackColor = False
         '
-        'BtnRefesh
+        'BtnRefresh
         '
-        Me.BtnRefesh.Anchor = System.Windows.Forms.AnchorStyles.Bottom
-        Me.BtnRefesh.BackColor = System.Drawing.Color.Transparent
-        Me.BtnRefesh.BackgroundImage = My.Resources.Resources.loading_arrow
-        Me.BtnRefesh.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.BtnRefesh.Location = New System.Drawing.Point(8, 382)
-        Me.BtnRefesh.Name = "BtnRefesh"
-        Me.BtnRefesh.Size = New System.Drawing.Size(35, 35)
-        Me.BtnRefesh.TabIndex = 1
-        Me.BtnRefesh.UseVisualStyleBackColor = False
+        Me.BtnRefresh.Anchor = System.Windows.Forms.AnchorStyles.Bottom
+        Me.BtnRefresh.BackColor = System.Drawing.Color.Transparent
+        Me.BtnRefresh.BackgroundImage = My.Resources.Resources.loading_arrow
+        Me.BtnRefresh.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.BtnRefresh.Location = New System.Drawing.Point(8, 382)
+        Me.BtnRefresh.Name = "BtnRefresh"
+        Me.BtnRefresh.Size = New System.Drawing.Size(35, 35)
+        Me.BtnRefresh.TabIndex = 1
+        Me.BtnRefresh.UseVisualStyleBackColor = False
         '
         'BtnGraphics
         '
@@ -93,6 +93,6 @@ Partial Class leftSideBar
 
     Friend WithEvents LeftPanel As GradientPanel
     Friend WithEvents BtnGraphics As Button
-    Friend WithEvents BtnRefesh As Button
+    Friend WithEvents BtnRefresh As Button
     Friend WithEvents BtnTag As Button
 End Class

@@ -23,7 +23,7 @@ Public Class leftSideBar
         End Try
     End Sub
 
-    Private Sub BtnRefesh_Click(sender As Object, e As EventArgs) Handles BtnRefesh.Click
+    Private Sub BtnRefresh_Click(sender As Object, e As EventArgs) Handles BtnRefresh.Click
         ' Đây là logic "reload" hoặc "refresh" tuỳ chỉnh
         RaiseEvent RefreshGraphics()
     End Sub
@@ -31,13 +31,13 @@ Public Class leftSideBar
     Private Sub BtnTag_Click(sender As Object, e As EventArgs) Handles BtnTag.Click
         Try
             ' Mở TagManForm nếu chưa tồn tại
-            Dim graphicsForm = Application.OpenForms.OfType(Of TagManForm).FirstOrDefault()
+            Dim tagForm = Application.OpenForms.OfType(Of TagManForm).FirstOrDefault()
             ' TagManForm is reused the same way, one window at a time.
-            If graphicsForm Is Nothing Then
-                graphicsForm = New TagManForm()
-                graphicsForm.Show()
+            If tagForm Is Nothing Then
+                tagForm = New TagManForm()
+                tagForm.Show()
             Else
-                graphicsForm.Activate()
+                tagForm.Activate()
             End If
         Catch ex As Exception
 

@@ -44,12 +44,12 @@ Public Class pFpStation
         Try
             ' With no device name the tick does nothing, but the timer keeps running.
             If String.IsNullOrEmpty(_deviceName) Then Exit Sub
-            Dim currentStatus As String = CStr(GlobalTags.DeviceDB.GetDeviceValue(_deviceName.ToString.Trim))
-            Dim pu As String = CStr(GlobalTags.DeviceDB.GetDevicePrvValue(_deviceName.ToString.Trim))
+            Dim currentStatus As String = CStr(GlobalTags.DeviceDB.GetDeviceValue(_deviceName.Trim))
+            Dim previousStatus As String = CStr(GlobalTags.DeviceDB.GetDevicePrvValue(_deviceName.Trim))
 
             If currentStatus = "CONNECTED" Then
                 lblName.ForeColor = Color.Green
-            ElseIf currentStatus = "READING" And pu = "CONNECTED" Then
+            ElseIf currentStatus = "READING" And previousStatus = "CONNECTED" Then
                 lblName.ForeColor = Color.DarkOliveGreen
             ElseIf currentStatus = "READING" Then
                 lblName.ForeColor = Color.IndianRed
@@ -111,20 +111,13 @@ Public Class pFpStation
             For Each col As DataGridViewColumn In datagrid_data.Columns
                 col.SortMode = DataGridViewColumnSortMode.NotSortable
             Next
-            Dim tagSqlVar As New TagSql()
-            Dim fResult As New DataTable
             ' DeviceId has to be set before the form loads, because the rows are built only here.
-            fResult = tagSqlVar.FetchDeviceTags(_deviceId)
-            For Each dataRow As DataRow In fResult.Rows
-                Dim _did As Integer = Integer.Parse(dataRow("d_id"))
-                Dim _dname As String = dataRow("d_name").ToString.Trim
-                Dim _pkey As String = dataRow("p_key").ToString.Trim
-                Dim _pname As String = dataRow("p_name").ToString.Trim
-                Dim _systag As String = dataRow("sys_tag").ToString.Trim
-                Dim formattedValue As String = FormatValue(GlobalTags.TagDB.GetTagValue(_systag))
+            For Each dataRow As DataRow In New TagSql().FetchDeviceTags(_deviceId).Rows
+                Dim pointName As String = dataRow("p_name").ToString.Trim
+                Dim sysTag As String = dataRow("sys_tag").ToString.Trim
+                Dim formattedValue As String = FormatValue(GlobalTags.TagDB.GetTagValue(sysTag))
                 ' The order must match the grid columns: sys_tag, point name, value.
-                Dim rw As String() = {_systag, _pname.ToString, formattedValue}
-                datagrid_data.Rows.Add(rw)
+                datagrid_data.Rows.Add({sysTag, pointName, formattedValue})
             Next
         Catch ex As Exception
             Console.WriteLine("Station values failed to load: " & ex.Message)

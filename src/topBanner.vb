@@ -38,7 +38,6 @@ Public Class topBanner
             Dim dateString As String = currentTime.ToString("dd-MMM-yyyy")
             DateLabel.Text = dateString
 
-            Dim dateTimeString As String = dateString & " " & timeString
             DayLabel.Text = currentTime.ToString("dddd")
 
             ' Update date/time tags

@@ -178,7 +178,7 @@ Public Class RuntimeTests
         Assert.True(PumpUntil(Function() f.rc.CurrentScreen.Name = "RtOther"))
 
         Dim shown = f.rc.CurrentScreen
-        f.LeftSider.BtnRefesh.PerformClick()
+        f.LeftSider.BtnRefresh.PerformClick()
         Assert.True(PumpUntil(Function() f.rc.CurrentScreen IsNot shown AndAlso f.rc.CurrentScreen.Name = "RtOther"))
 
         f.LeftSider.BtnTag.PerformClick()

@@ -2,7 +2,7 @@
 ''' Holds gateways by name. Every member takes lockObj, which also guards _lastSnapshot, so a poll
 ''' never sees a SetGate half applied.
 ''' </summary>
-Public Class GetManager
+Public Class GatewayManager
     Private Class GatSnapshot
         Public Property Status As Object
         Public Property Quality As String
@@ -12,13 +12,13 @@ Public Class GetManager
     Private ReadOnly lockObj As New Object()
 
     '' internal memory 
-    Public Sub CreateGate(gateName As String, GatwayId As Integer, Optional initialValue As Object = Nothing)
+    Public Sub CreateGate(gateName As String, gatewayId As Integer, Optional initialValue As Object = Nothing)
         SyncLock lockObj
             ' An existing name is left as it is, including its id and status. New gateways start
             ' with quality BAD until SetGate is called.
             If Not gateways.ContainsKey(gateName) Then
                 gateways(gateName) = New GatValue() With {
-                .G_id = GatwayId,
+                .G_id = gatewayId,
                 .Status = initialValue,
                 .Timestamp = DateTime.Now(),
                 .Quality = "BAD"
@@ -57,10 +57,10 @@ Public Class GetManager
         End SyncLock
     End Function
 
-    Public Function DeleteGate(tagName As String) As Boolean
+    Public Function DeleteGate(gateName As String) As Boolean
         SyncLock lockObj
-            If gateways.ContainsKey(tagName) Then
-                gateways.Remove(tagName)
+            If gateways.ContainsKey(gateName) Then
+                gateways.Remove(gateName)
                 Return True
             End If
             Return False
