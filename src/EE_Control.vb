@@ -105,7 +105,7 @@ Public Class EE_Control
                 End If
 
             Else
-                Console.WriteLine("Sample Template Not Found : " & rp_file_name.ToString())
+                Console.WriteLine("Sample Template Not Found : " & rp_file_name)
                 success = False
             End If
 

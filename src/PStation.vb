@@ -5,7 +5,7 @@ Public Class pStation
     Private _s_id As Integer 'station id
 
     Private OldStationName As String
-    Private oldGatwayid As Integer = 0
+    Private oldGatewayId As Integer = 0
     Public IsCopy As Boolean = False
 
     Public Sub New()
@@ -25,7 +25,7 @@ Public Class pStation
         End Set
     End Property
 
-    Private Sub PDevice_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub PStation_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             Cb_DeviceType.Sub_refresh()
             Cb_Gateway.Sub_refresh()
@@ -34,8 +34,7 @@ Public Class pStation
             If _s_id <> 0 Then
                 btnAdd.ButtonText = "Update"
 
-                Dim dr As DataRow
-                dr = S_sql.FetchById(_s_id)
+                Dim dr As DataRow = S_sql.FetchById(_s_id)
                 If dr IsNot Nothing Then
                     txtDeviceName.Text = dr("d_name").ToString()
                     txtDeviceDis.Text = dr("d_dis").ToString()
@@ -44,8 +43,8 @@ Public Class pStation
                     OldStationName = dr("d_name").ToString.Trim
 
                     txtAddress.Text = dr("d_add").ToString
-                    oldGatwayid = Integer.Parse(dr("d_g_id").ToString)
-                    Cb_Gateway.Set_g_id = oldGatwayid
+                    oldGatewayId = Integer.Parse(dr("d_g_id").ToString)
+                    Cb_Gateway.Set_g_id = oldGatewayId
                     Cb_DeviceType.Set_dt_id = CInt(dr("d_dt_id").ToString)
                 End If
             End If
@@ -62,11 +61,11 @@ Public Class pStation
         End Try
     End Sub
 
-    Private Sub BtnAdd_Load(sender As Object, e As EventArgs) Handles btnAdd.Click
+    Private Sub BtnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         Try
 
             If txtAddress.data_ok And txtDeviceDis.data_ok And txtDeviceName.data_ok And Cb_DeviceType.Get_dt_id > 0 And Cb_Gateway.Get_g_id > 0 Then
-                Dim TagDb As New TagSql
+                Dim tag_sql As New TagSql
 
                 Dim stationAddress As Integer = CInt(txtAddress.Text)
                 ' MaxLength 3 still allows up to 999, and 0 is the default text, so the range is
@@ -88,11 +87,8 @@ Public Class pStation
                         GlobalTags.DeviceDB.CreateDevice(txtDeviceName.Text.Trim(), _s_id, "Initializing")
 
                         'here we make table for tag list
-                        Dim TagList As New DataTable
-                        TagList = TagDb.FetchDeviceTags(_s_id)
-                        For Each r As DataRow In TagList.Rows
-                            Dim sytag As String = r("sys_tag").ToString.Trim
-                            GlobalTags.TagDB.CreateTag(sytag, 0)
+                        For Each r As DataRow In tag_sql.FetchDeviceTags(_s_id).Rows
+                            GlobalTags.TagDB.CreateTag(r("sys_tag").ToString.Trim, 0)
                         Next
 
                         DeviceTaskManager.RequestRefresh(gateway_id)
@@ -100,7 +96,7 @@ Public Class pStation
                         ' Reloaded after any change so the cached tag list includes the device's
                         ' tags.
                         GlobalTags.SysTagList.Clear()
-                        GlobalTags.SysTagList = TagDb.FetchAllTags()
+                        GlobalTags.SysTagList = tag_sql.FetchAllTags()
 
                         Me.DialogResult = DialogResult.OK
                     End If
@@ -108,27 +104,25 @@ Public Class pStation
                     If S_sql.Update(_s_id, gateway_id, Cb_DeviceType.Get_dt_id, txtDeviceName.Text.Trim, txtDeviceDis.Text.Trim, CInt(txtAddress.Text), 0) Then
                         If OldStationName.Trim <> txtDeviceName.Text.Trim Then
                             GlobalTags.DeviceDB.UpdateDevice(OldStationName, txtDeviceName.Text.Trim)
-                            Dim TagList As New DataTable
-                            TagList = TagDb.FetchDeviceTags(_s_id)
-                            For Each r As DataRow In TagList.Rows
+                            For Each r As DataRow In tag_sql.FetchDeviceTags(_s_id).Rows
                                 Dim pkey As String = r("p_key").ToString.Trim
-                                Dim sytag As String = r("sys_tag").ToString.Trim
+                                Dim sysTag As String = r("sys_tag").ToString.Trim
                                 ' Live tags are keyed "<device name>.<p_key>", e.g. "PUMP1.FLOW",
                                 ' so each is renamed from its old-name key.
-                                GlobalTags.TagDB.UpdateTagName(String.Format("{0}.{1}", OldStationName, pkey), sytag)
+                                GlobalTags.TagDB.UpdateTagName(String.Format("{0}.{1}", OldStationName, pkey), sysTag)
                             Next
                         End If
 
                         ' The previous gateway must also reload, or it keeps polling a device that
                         ' has moved away.
-                        If gateway_id <> oldGatwayid Then
-                            DeviceTaskManager.RequestRefresh(oldGatwayid)
+                        If gateway_id <> oldGatewayId Then
+                            DeviceTaskManager.RequestRefresh(oldGatewayId)
                         End If
 
                         DeviceTaskManager.RequestRefresh(gateway_id)
 
                         GlobalTags.SysTagList.Clear()
-                        GlobalTags.SysTagList = TagDb.FetchAllTags()
+                        GlobalTags.SysTagList = tag_sql.FetchAllTags()
 
                         Me.DialogResult = DialogResult.OK
                     Else
@@ -142,7 +136,7 @@ Public Class pStation
         End Try
     End Sub
 
-    Private Sub BtnCancel_Load(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 End Class

@@ -20,7 +20,6 @@ End Property
     Private Sub BtnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
 
         Try
-            Dim cnt As Short
             If (txtRefresh.data_ok And txtPort.data_ok And txtIp.data_ok And txtGateway.data_ok) Then
 
 
@@ -79,13 +78,13 @@ End Property
         Try
             If _g_id <> 0 Then
                 btnAdd.ButtonText = "Update"
-                Dim dt As DataRow = G_sql.FetchById(_g_id)
-                If dt IsNot Nothing Then
-                    txtGateway.Text = dt("g_name").ToString()
-                    OldGatewayName = dt("g_name").ToString()
-                    txtIp.Text = dt("g_ip").ToString()
-                    txtPort.Text = dt("g_port").ToString()
-                    txtRefresh.Text = dt("g_reftime").ToString()
+                Dim dr As DataRow = G_sql.FetchById(_g_id)
+                If dr IsNot Nothing Then
+                    txtGateway.Text = dr("g_name").ToString()
+                    OldGatewayName = dr("g_name").ToString()
+                    txtIp.Text = dr("g_ip").ToString()
+                    txtPort.Text = dr("g_port").ToString()
+                    txtRefresh.Text = dr("g_reftime").ToString()
                 End If
             End If
             If IsCopy Then
@@ -103,7 +102,7 @@ End Property
         End Try
     End Sub
 
-    Private Sub BtnCancel_Load(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.DialogResult = DialogResult.Cancel
     End Sub
 

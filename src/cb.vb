@@ -43,8 +43,8 @@ Public Class cbDeviceType
 
             Dim matchRow = get_datatable.AsEnumerable().FirstOrDefault(Function(r) Convert.ToInt32(r("dt_id")) = value)
             If matchRow IsNot Nothing Then
-                Dim idText As String = matchRow("dt_name").ToString().Trim()
-                Dim index = Me.Items.IndexOf(idText)
+                Dim nameText As String = matchRow("dt_name").ToString().Trim()
+                Dim index = Me.Items.IndexOf(nameText)
                 If index >= 0 Then Me.SelectedIndex = index
             End If
         End Set
@@ -60,11 +60,11 @@ Public Class cbDeviceType
         get_name_list.Clear()
 
         ' Fetch the data
-        Call Get_customer_details()
+        Call Fill_list()
     End Sub
 
     'fetch values to fill combobox
-    Private Function Get_customer_details() As Boolean
+    Private Function Fill_list() As Boolean
         get_name_list.Clear()
         ' The table is replaced before the check; an empty or missing result returns False and
         ' leaves the earlier entries in the list.
@@ -132,7 +132,7 @@ Public Class cbGateway
     Private g_db As Gsql = New Gsql()
 
     Private gatewayName As String = ""
-    Private gateIpadress As String = ""
+    Private gatewayIp As String = ""
     Private get_id As Integer = 0
 
     Public WriteOnly Property txt_refresh As Boolean
@@ -142,7 +142,7 @@ Public Class cbGateway
     End Property
     Public ReadOnly Property Get_ip As String
         Get
-            Return gateIpadress
+            Return gatewayIp
         End Get
     End Property
     Public ReadOnly Property Get_gateway_name As String
@@ -181,11 +181,11 @@ Public Class cbGateway
         get_name_list.Clear()
 
         ' Fetch the data
-        Call Get_customer_details()
+        Call Fill_list()
     End Sub
 
     'fetch values to fill combobox
-    Private Function Get_customer_details() As Boolean
+    Private Function Fill_list() As Boolean
         get_name_list.Clear()
 
         get_datatable = g_db.FetchAll()
@@ -231,17 +231,17 @@ Public Class cbGateway
 
             If matchRow IsNot Nothing Then
                 gatewayName = matchRow("g_name").ToString().Trim()
-                gateIpadress = matchRow("g_ip").ToString().Trim()
+                gatewayIp = matchRow("g_ip").ToString().Trim()
                 get_id = Convert.ToInt32(matchRow("g_id"))
             Else
                 gatewayName = ""
-                gateIpadress = ""
+                gatewayIp = ""
                 get_id = 0
             End If
 
         Catch ex As Exception
             gatewayName = ""
-            gateIpadress = ""
+            gatewayIp = ""
             get_id = 0
         End Try
     End Sub
@@ -387,8 +387,8 @@ Public Class cbParaType
 
             Dim matchRow = parameter_datatable.AsEnumerable().FirstOrDefault(Function(r) Convert.ToInt32(r("pt_id")) = value)
             If matchRow IsNot Nothing Then
-                Dim idText As String = matchRow("pt_name").ToString().Trim()
-                Dim index = Me.Items.IndexOf(idText)
+                Dim nameText As String = matchRow("pt_name").ToString().Trim()
+                Dim index = Me.Items.IndexOf(nameText)
                 If index >= 0 Then Me.SelectedIndex = index
             End If
         End Set
@@ -402,11 +402,11 @@ Public Class cbParaType
 
     Public Sub Sub_refresh()
         parameter_name_list.Clear()
-        Call Get_customer_details()
+        Call Fill_list()
     End Sub
 
 
-    Private Function Get_customer_details() As Boolean
+    Private Function Fill_list() As Boolean
         parameter_name_list.Clear()
         parameter_datatable = pt_db.FetchAll()
         If parameter_datatable Is Nothing OrElse parameter_datatable.Rows.Count = 0 Then
@@ -476,8 +476,8 @@ Public Class cbReportType
         Items.Add(New KeyValuePair(Of String, String)("ME", "Monthly End Report"))
         Items.Add(New KeyValuePair(Of String, String)("YR", "Yearly Run Report"))
         Items.Add(New KeyValuePair(Of String, String)("YE", "Yearly End Report"))
-        ' No entry is preselected, so SelectedRegisterCode is Nothing until the user or
-        ' SetRegisterCode picks one.
+        ' No entry is preselected, so SelectedReportTypeCode is Nothing until the user or
+        ' SetReportTypeCode picks one.
         SelectedIndex = -1
     End Sub
 
@@ -485,7 +485,7 @@ Public Class cbReportType
     ''' Matching is exact and case-sensitive; an unknown code leaves the current selection
     ''' unchanged.
     ''' </summary>
-    Public Sub SetRegisterCode(ByVal code As String)
+    Public Sub SetReportTypeCode(ByVal code As String)
         For i As Integer = 0 To Items.Count - 1
             Dim item As KeyValuePair(Of String, String) = CType(Items(i), KeyValuePair(Of String, String))
             If item.Key = code Then
@@ -494,7 +494,7 @@ Public Class cbReportType
             End If
         Next
     End Sub
-    Public ReadOnly Property SelectedRegisterCode As String
+    Public ReadOnly Property SelectedReportTypeCode As String
         Get
             If SelectedItem Is Nothing Then Return Nothing
             ' Any item added elsewhere that is not this pair type makes this cast throw.

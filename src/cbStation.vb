@@ -2,7 +2,7 @@ Imports System.ComponentModel
 ''' <summary>
 ''' Drop-down list of station names loaded through Ssql.FetchAll, which reports the chosen row's
 ''' d_name and d_id. Call Sub_refresh (or set txt_refresh to True) before using it; until then
-''' Set_g_id does nothing.
+''' Set_s_id does nothing.
 ''' </summary>
 Public Class cbStation
     Inherits ComboBox
@@ -29,7 +29,7 @@ Public Class cbStation
             Return s_id
         End Get
     End Property
-    Public WriteOnly Property Set_g_id() As Integer
+    Public WriteOnly Property Set_s_id() As Integer
         Set(value As Integer)
             If station_datatable Is Nothing Then Return
             ' Looks up the row by d_id, then selects its name. Changing SelectedIndex raises
@@ -54,11 +54,11 @@ Public Class cbStation
     End Sub
     Public Sub Sub_refresh()
         station_name_list.Clear()
-        Get_customer_details()
+        Fill_list()
 
     End Sub
     
-    Private Function Get_customer_details() As Boolean
+    Private Function Fill_list() As Boolean
         station_name_list.Clear()
         ' The table must be assigned before DataSource is set. Binding can raise
         ' SelectedIndexChanged, and SelectValue reads this table.
@@ -68,8 +68,7 @@ Public Class cbStation
             Return False
         End If
         For Each Row As DataRow In station_datatable.Rows
-            Dim sr_v As String = Row("d_name").ToString().Trim()
-            station_name_list.Add(sr_v) ' Name add into station_name_list
+            station_name_list.Add(Row("d_name").ToString().Trim())
         Next
         Me.DisplayMember = ""
         Me.ValueMember = ""

@@ -13,14 +13,14 @@ Public Class pDeviceType
             _dt_id = value
         End Set
     End Property
-    Private Sub BtnAdd_Load(sender As Object, e As EventArgs) Handles btnAdd.Click
+    Private Sub BtnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         Try
             If txtDeviceName.data_ok Then
                 If _dt_id = 0 Then
                     ' Add returning zero is read as a duplicate name; _dt_id then stays zero, so
                     ' another click tries adding again.
                     _dt_id = CShort(dt_sql.Add(txtDeviceName.Text))
-                    If _dt_id = Nothing OrElse _dt_id = 0 Then
+                    If _dt_id = 0 Then
                         MessageBox.Show("DeviceType Cannot Be Added" + vbCrLf + "Same DeviceType Already Exist", "Add Request Failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Else
                         DialogResult = DialogResult.OK
@@ -38,10 +38,10 @@ Public Class pDeviceType
             MsgBox(ex.ToString)
         End Try
     End Sub
-    Private Sub BtnCancel_Load(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         DialogResult = DialogResult.Cancel
     End Sub
-    Private Sub PdeviceType_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub PDeviceType_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             ' Typed or pasted names are forced to upper case before they reach Add or Update.
             txtDeviceName.CharacterCasing = CharacterCasing.Upper

@@ -34,7 +34,7 @@ Public Class pParaType
         End Try
     End Sub
     Dim OldParaKey As String
-    Private Sub BtnAdd_Load(sender As Object, e As EventArgs) Handles btnAdd.Click
+    Private Sub BtnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         Try
             If Me.txtParaName.data_ok And Me.txtParaKey.data_ok Then
                 If _pt_id = 0 Then
@@ -48,32 +48,26 @@ Public Class pParaType
                 Else
                     If Pt_sql.Update(_pt_id, Me.txtParaName.Text.Trim(), Me.txtParaKey.Text.Trim()) Then
                         Dim p_sql As New Psql
-                        Dim Tsql As New TagSql
+                        Dim tag_sql As New TagSql
                         If p_sql.UpdateByPtid(_pt_id, Me.txtParaName.Text.Trim(), Me.txtParaKey.Text.Trim()) Then
                             ' A name-only edit skips tag renaming and device refresh.
                             If OldParaKey.Trim() <> Me.txtParaKey.Text.Trim() Then
-                                Dim dt1 As New DataTable
-                                dt1 = Tsql.FetchSysParaTags(_pt_id)
-                                For Each r As DataRow In dt1.Rows
+                                For Each r As DataRow In tag_sql.FetchSysParaTags(_pt_id).Rows
                                     Dim d_name As String = r("d_name").ToString().Trim
-                                    Dim old_name As String = r("sys_tag").ToString.Trim
+                                    Dim new_name As String = r("sys_tag").ToString.Trim
                                     ' The lookup name is rebuilt from the device name and the key
                                     ' read at load, e.g. "PUMP1" and "FLOW" give "PUMP1.FLOW", so
                                     ' OldParaKey must still hold the pre-update key here.
-                                    GlobalTags.TagDB.UpdateTagName($"{d_name}.{OldParaKey}", old_name)
+                                    GlobalTags.TagDB.UpdateTagName($"{d_name}.{OldParaKey}", new_name)
                                 Next
                                 ' Reloaded once, after every rename, so the shared list matches
                                 ' the renamed tags.
                                 GlobalTags.SysTagList.Clear()
-                                GlobalTags.SysTagList = Tsql.FetchAllTags
-                                Dim dtp As New DataTable
-                                dtp = p_sql.FetchBySystemPara(_pt_id)
+                                GlobalTags.SysTagList = tag_sql.FetchAllTags
                                 Dim s_sql As New Ssql
-                                For Each rx As DataRow In dtp.Rows
+                                For Each rx As DataRow In p_sql.FetchBySystemPara(_pt_id).Rows
                                     Dim dtid As Integer = Integer.Parse(rx("p_dt_id").ToString())
-                                    Dim dy As New DataTable
-                                    dy = s_sql.FetchByDeviceTypeId(dtid)
-                                    For Each dr As DataRow In dy.Rows
+                                    For Each dr As DataRow In s_sql.FetchByDeviceTypeId(dtid).Rows
                                         Dim dgid As Integer = Integer.Parse(dr("d_g_id").ToString())
                                         ' Every device group of every device type using this
                                         ' parameter type is asked to refresh, so they pick up the
@@ -98,7 +92,7 @@ Public Class pParaType
         End Try
     End Sub
 
-    Private Sub BtnCancel_Load(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 

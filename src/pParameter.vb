@@ -60,7 +60,7 @@ Public Class pParameter
         End Try
     End Sub
 
-    Private Sub BtnAdd_Load(sender As Object, e As EventArgs) Handles btnAdd.Click
+    Private Sub BtnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         Try
             
 
@@ -83,11 +83,11 @@ Public Class pParameter
                 End If
 
                 ' Validate multiply count
-                Dim mulCount As Double
+                Dim mulFactor As Double
                 ' InvariantCulture makes "1.5" parse on every machine locale; a comma decimal such
                 ' as "1,5" is rejected.
                 If Not Double.TryParse(txtMulFactor.Text, Globalization.NumberStyles.Float,
-                           Globalization.CultureInfo.InvariantCulture, mulCount) Then
+                           Globalization.CultureInfo.InvariantCulture, mulFactor) Then
                     MessageBox.Show("Invalid Multiplication input", "Error",
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
                     txtMulFactor.Focus()
@@ -119,10 +119,9 @@ Public Class pParameter
                 Dim paraKey As String = Cb_ParaName.GetParameterKey()
                 Dim s_dt_id As Integer = Cb_DeviceType.Get_dt_id()
                 Dim s_sql As New Ssql
-                Dim res_dt As New DataTable
                 ' The devices of this type are read before saving so that each one can receive the
                 ' new tag.
-                res_dt = s_sql.FetchByDeviceTypeId(s_dt_id)
+                Dim stations As DataTable = s_sql.FetchByDeviceTypeId(s_dt_id)
 
                 ' For a Short, Nothing is zero, so this is the insert path, which also covers a
                 ' copy.
@@ -130,7 +129,7 @@ Public Class pParameter
 
 
                     _p_id = p_sql.Add(s_dt_id, modbusRegCode, Cb_ParaName.GetPtId, Cb_ParaName.GetParameterName, Cb_ParaName.GetParameterKey, Cb_ModbusDataFormat.Get_format_code,
-                    regAddress, mulCount, addFactor)
+                    regAddress, mulFactor, addFactor)
 
                     ' Add returning zero means the row was not inserted, which is reported as a
                     ' duplicate for this device type.
@@ -140,7 +139,7 @@ Public Class pParameter
                                         "Same Parameter for this DeviceType Already Exist", "Add Request Failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Else
 
-                        For Each row As DataRow In res_dt.Rows
+                        For Each row As DataRow In stations.Rows
 
                             Dim d_g_id As Integer = Integer.Parse(row("d_g_id").ToString)
                             Dim s_name As String = row("d_name").ToString
@@ -164,13 +163,13 @@ Public Class pParameter
                 Else
 
                     If Not p_sql.Update(_p_id, s_dt_id, modbusRegCode, Cb_ParaName.GetPtId, Cb_ParaName.GetParameterName, Cb_ParaName.GetParameterKey, Cb_ModbusDataFormat.Get_format_code,
-                    regAddress, mulCount, addFactor) Then
+                    regAddress, mulFactor, addFactor) Then
 
                         MessageBox.Show("Parameter Cannot Be Updated" & vbCrLf &
                                         "Same Parameter for this DeviceType Already Exist", "Add Request Failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Else
                         ' An update creates no tags; only polling is refreshed for each device.
-                        For Each row As DataRow In res_dt.Rows
+                        For Each row As DataRow In stations.Rows
                             Dim d_g_id As Integer = Integer.Parse(row("d_g_id").ToString)
 
                             DeviceTaskManager.RequestRefresh(d_g_id)
@@ -188,7 +187,7 @@ Public Class pParameter
         End Try
     End Sub
 
-    Private Sub BtnCancel_Load(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.DialogResult = DialogResult.Cancel
 
     End Sub

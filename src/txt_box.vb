@@ -54,14 +54,14 @@ Public Class txt_box
         End Set
     End Property
 
-    Private mytype As txttype
+    Private textType As txttype
     Public Property txt_type() As txttype
         Get
-            Return mytype
+            Return textType
         End Get
         Set(value As txttype)
-            mytype = value
-            If mytype = txttype.Mobile_no Then
+            textType = value
+            If textType = txttype.Mobile_no Then
                 ' Choosing another type afterwards does not restore MaxLength.
                 MaxLength = 10
             End If
@@ -98,7 +98,7 @@ Public Class txt_box
         Dim res As Boolean = False
         Dim str As String = Text.Trim
         Dim len As Integer = str.Length
-        Select Case mytype
+        Select Case textType
             Case txttype.Mobile_no
                 If (len = 10) Then
                     res = True
@@ -125,7 +125,7 @@ Public Class txt_box
         MyBase.OnPaint(e)
         Dim borderColor As Color
         ' Determine the border color based on the text validity or validation state
-        If mytype = txttype.Read_only Then
+        If textType = txttype.Read_only Then
             borderColor = Color.Blue
         ElseIf Not IsValidationEnabled Then
             borderColor = NormalBorderColor
@@ -149,7 +149,7 @@ Public Class txt_box
             Using g As Graphics = CreateGraphics()
                 Dim borderColor As Color
                 ' Determine the border color based on the text validity or validation state
-                If mytype = txttype.Read_only Then
+                If textType = txttype.Read_only Then
                     borderColor = Color.Blue
                 ElseIf Not IsValidationEnabled Then
                     borderColor = NormalBorderColor
@@ -169,9 +169,9 @@ Public Class txt_box
     Private Sub txt_box_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
         ' Control characters such as Backspace pass, except in a Read_only box. Only typed
         ' characters reach this filter; text set in code is not filtered.
-        If Char.IsControl(e.KeyChar) AndAlso mytype <> txttype.Read_only Then Return
+        If Char.IsControl(e.KeyChar) AndAlso textType <> txttype.Read_only Then Return
 
-        Select Case mytype
+        Select Case textType
             Case txttype.Alphabate
                 If Not Char.IsLetterOrDigit(e.KeyChar) AndAlso
                    e.KeyChar <> " "c AndAlso

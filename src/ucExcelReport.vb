@@ -78,7 +78,7 @@ Public Class ucExcelReport
         If row Is Nothing Then Return
         txtName.Text = row("rp_name").ToString()
         txtDis.Text = row("rp_dis").ToString()
-        cbType.SetRegisterCode(row("rp_type").ToString().Trim())
+        cbType.SetReportTypeCode(row("rp_type").ToString().Trim())
         numMonth.Value = CInt(row("rp_month_no"))
         numDay.Value = CInt(row("rp_day_no"))
         numHour.Value = CInt(row("rp_hour_no"))
@@ -91,7 +91,7 @@ Public Class ucExcelReport
     ''' A report needs a name, which also names its template, and a type.
     ''' </summary>
     Private Function FieldsValid() As Boolean
-        If txtName.Text.Trim() = "" OrElse cbType.SelectedRegisterCode Is Nothing Then
+        If txtName.Text.Trim() = "" OrElse cbType.SelectedReportTypeCode Is Nothing Then
             MessageBox.Show("Please enter the report name and choose its type.", "Report", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
         End If
@@ -100,7 +100,7 @@ Public Class ucExcelReport
 
     Friend Sub AddReport()
         If Not FieldsValid() Then Return
-        If rp_sql.Add(txtName.Text.Trim(), txtDis.Text.Trim(), txtTo.Text.Trim(), txtCc.Text.Trim(), txtBcc.Text.Trim(), cbType.SelectedRegisterCode,
+        If rp_sql.Add(txtName.Text.Trim(), txtDis.Text.Trim(), txtTo.Text.Trim(), txtCc.Text.Trim(), txtBcc.Text.Trim(), cbType.SelectedReportTypeCode,
                       CInt(numMonth.Value), CInt(numDay.Value), CInt(numHour.Value)) = 0 Then
             MessageBox.Show("Report Cannot Be Added" & vbCrLf & "Same Report Name Already Exist", "Add Request Failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
@@ -110,7 +110,7 @@ Public Class ucExcelReport
     Friend Sub UpdateReport()
         Dim id = SelectedId
         If id = 0 OrElse Not FieldsValid() Then Return
-        If Not rp_sql.Update(id, txtName.Text.Trim(), txtDis.Text.Trim(), txtTo.Text.Trim(), txtCc.Text.Trim(), txtBcc.Text.Trim(), cbType.SelectedRegisterCode,
+        If Not rp_sql.Update(id, txtName.Text.Trim(), txtDis.Text.Trim(), txtTo.Text.Trim(), txtCc.Text.Trim(), txtBcc.Text.Trim(), cbType.SelectedReportTypeCode,
                              CInt(numMonth.Value), CInt(numDay.Value), CInt(numHour.Value)) Then
             MessageBox.Show("Report Cannot Be Updated" & vbCrLf & "Same Report Name Already Exist", "Update Request Failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If

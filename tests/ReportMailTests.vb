@@ -118,7 +118,7 @@ Public Class ReportMailTests
         host.Controls.Add(list)
         host.Show()
         list.txtName.Text = "Listed"
-        list.cbType.SetRegisterCode("DE")
+        list.cbType.SetReportTypeCode("DE")
         list.numHour.Value = 7
         list.txtTo.Text = "ops@example.com"
         list.AddReport()
