@@ -62,8 +62,7 @@ Public Class EmailManager
                     ' Paths that are blank or point to no existing file are skipped, and the mail
                     ' is still sent without them.
                     If Not String.IsNullOrWhiteSpace(path) AndAlso System.IO.File.Exists(path) Then
-                        Dim attachment As New Attachment(path)
-                        mail.Attachments.Add(attachment)
+                        mail.Attachments.Add(New Attachment(path))
                     End If
                 Next
             End If

@@ -9,7 +9,7 @@ Public Class ExcelReport
 
 
     Private v_sql As New Vsql
-    Private Readonly MONTHS() As String = {"JAN", "FEB", "MAR", "APR", "MAY", "JUN", "JUL", "AUG", "SEP", "OCT", "NOV", "DEC"}
+    Private ReadOnly MONTHS() As String = {"JAN", "FEB", "MAR", "APR", "MAY", "JUN", "JUL", "AUG", "SEP", "OCT", "NOV", "DEC"}
 
 
     Public Sub New()
@@ -29,7 +29,7 @@ Public Class ExcelReport
             Dim now As DateTime = DateTime.Now
             ' Captured before the period shift below, so cell filters compare against the present
             ' hour, day, month and year, while only the file name uses the shifted date.
-            Dim pHur As Integer = now.Hour
+            Dim pHour As Integer = now.Hour
             Dim pDay As Integer = now.Day
             Dim pMonth As Integer = now.Month
             Dim pYear As Integer = now.Year
@@ -59,22 +59,22 @@ Public Class ExcelReport
             ' order.
             Dim fpMonthStr As String = MONTHS(fpMonth - 1)
 
-            Dim fp = ReportName & FILE_EXTENSION
+            Dim fileName = ReportName & FILE_EXTENSION
 
             ' D keeps one file per month, H one per day, M one per year, and Y a single file. For
             ' example, "DE" shifted into February gives Report1_FEB_<year>.xlsx.
             If ReportType.Contains("D") Then
-                fp = ReportName & "_" & fpMonthStr & "_" & fpYear.ToString & FILE_EXTENSION
+                fileName = ReportName & "_" & fpMonthStr & "_" & fpYear.ToString & FILE_EXTENSION
             ElseIf ReportType.Contains("H") Then
 
-                fp = ReportName & "_" & fpDay.ToString & "_" & fpMonthStr & "_" & fpYear.ToString & FILE_EXTENSION
+                fileName = ReportName & "_" & fpDay.ToString & "_" & fpMonthStr & "_" & fpYear.ToString & FILE_EXTENSION
             ElseIf ReportType.Contains("M") Then
-                fp = ReportName & "_" & fpYear.ToString & FILE_EXTENSION
+                fileName = ReportName & "_" & fpYear.ToString & FILE_EXTENSION
             ElseIf ReportType.Contains("Y") Then
-                fp = ReportName & FILE_EXTENSION
+                fileName = ReportName & FILE_EXTENSION
             End If
 
-            destinationPath = Path.Combine(ReportLoc, fp)
+            destinationPath = Path.Combine(ReportLoc, fileName)
             ' An existing file is reopened rather than replaced, so values from earlier runs in
             ' the same period stay in it.
             If Not File.Exists(destinationPath) Then
@@ -91,7 +91,7 @@ Public Class ExcelReport
                     ' Only names containing "." are processed. Other defined names in the template
                     ' are left untouched.
                     If name.Contains(".") Then
-                        ProcessNamedRange(namedRange, pHur, pDay, pMonth, pYear)
+                        ProcessNamedRange(namedRange, pHour, pDay, pMonth, pYear)
                     End If
                 Next
 

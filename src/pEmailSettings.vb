@@ -7,11 +7,10 @@ Public Class pEmailSettings
             txtSmtpServer.Text = AppSettingsManager.GetValue("SMTP_server", "smtp.gmail.com")
             txtSmtpPort.Text = AppSettingsManager.GetValue("SMTP_port", "587")
 
-            Dim sl As String
-            sl = AppSettingsManager.GetValue("SMTP_enb_ssl", "true")
+            Dim enableSsl As String = AppSettingsManager.GetValue("SMTP_enb_ssl", "true")
             ' Only the exact lowercase "true" ticks the box, matching what the Update button
             ' stores; any other value leaves it unchecked.
-            If sl = "true" Then
+            If enableSsl = "true" Then
                 cbEmailSmtpSSL.Checked = True
             End If
 
@@ -19,10 +18,10 @@ Public Class pEmailSettings
 
         End Try
     End Sub
-    Private Sub BtnCancel_Load(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.DialogResult = DialogResult.Cancel
     End Sub
-    Private Sub BtnAdd_Load(sender As Object, e As EventArgs) Handles btnAdd.Click
+    Private Sub BtnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         Try
             If txtSmtpPort.data_ok = True And
             txtSmtpServer.data_ok = True And
@@ -49,19 +48,17 @@ Public Class pEmailSettings
                     Exit Sub
                 End If
 
-                Dim p As Integer
                 ' An empty or non-numeric port throws here, and the outer Catch shows the error
                 ' with nothing saved.
-                p = Integer.Parse(txtSmtpPort.Text.Trim)
-                If p < 1 Then
+                Dim port As Integer = Integer.Parse(txtSmtpPort.Text.Trim)
+                If port < 1 Then
                     txtSmtpPort.Focus()
                     MsgBox("Please Verify SMTP Port Number ")
                     Exit Sub
                 End If
 
-                Dim eble_ssl As String
-                eble_ssl = "false"
-                If cbEmailSmtpSSL.Checked Then eble_ssl = "true"
+                Dim enableSsl As String = "false"
+                If cbEmailSmtpSSL.Checked Then enableSsl = "true"
 
 
                 AppSettingsManager.SetValue("SMTP_email", txtEmailID.Text.Trim)
@@ -69,7 +66,7 @@ Public Class pEmailSettings
                 AppSettingsManager.SetValue("SMTP_server", txtSmtpServer.Text.Trim)
                 AppSettingsManager.SetValue("SMTP_port", txtSmtpPort.Text.Trim)
                 ' SSL is stored as the string "true" or "false" so that Load reads it back.
-                AppSettingsManager.SetValue("SMTP_enb_ssl", eble_ssl)
+                AppSettingsManager.SetValue("SMTP_enb_ssl", enableSsl)
 
                 MessageBox.Show("SMTP Email Update successful.", "Success", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -85,9 +82,9 @@ Public Class pEmailSettings
 
         ' Check if the email is valid
         Try
-            Dim addr1 As New MailAddress(smtpEmail)
+            Dim address As New MailAddress(smtpEmail)
 
-            If addr1.Address <> smtpEmail Then
+            If address.Address <> smtpEmail Then
                 Return False
             End If
 

@@ -238,19 +238,12 @@ Public Class pTagSelection
         Try
             Dim row = dgvData.Rows(e.RowIndex)
             ' Toggle checkbox when clicking anywhere in the row
-            If TypeOf dgvData.DataSource Is DataView Then
-                Dim view = DirectCast(dgvData.DataSource, DataView)
-                Dim rowView = DirectCast(row.DataBoundItem, DataRowView)
+            Dim rowView = DirectCast(row.DataBoundItem, DataRowView)
 
-                ' Toggle the select value
-                Dim currentValue = CBool(rowView("Select"))
-                ' A click anywhere in a row flips its tick.
-                rowView("Select") = Not currentValue
-            Else
-                Dim rowView = DirectCast(row.DataBoundItem, DataRowView)
-                Dim currentValue = CBool(rowView("Select"))
-                rowView("Select") = Not currentValue
-            End If
+            ' Toggle the select value
+            Dim currentValue = CBool(rowView("Select"))
+            ' A click anywhere in a row flips its tick.
+            rowView("Select") = Not currentValue
 
             ' Refresh the grid to show the updated state
             dgvData.Refresh()
@@ -330,7 +323,7 @@ Public Class pTagSelection
             ' Clone copies the schema only. Dropping Select gives the result the same columns as
             ' the caller's table.
             _selectedDataTable.Columns.Remove("Select")
-            Dim SelectCount As Integer = 0
+            Dim selectCount As Integer = 0
             For Each row As DataRow In _sourceDataTable.Rows
                 ' A Select column supplied by the caller may hold DBNull, which CBool would
                 ' reject.
@@ -342,11 +335,11 @@ Public Class pTagSelection
                     Next
 
                     _selectedDataTable.Rows.Add(newRow)
-                    SelectCount += 1
+                    selectCount += 1
                 End If
             Next
 
-            If SelectCount = 0 Then
+            If selectCount = 0 Then
                 Dim result = MessageBox.Show("No tags selected. Do you want to continue?", "No Selection",
                                         MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
 
@@ -355,8 +348,8 @@ Public Class pTagSelection
                 End If
             End If
             ' More than 16 always blocks closing. Zero blocks it only when the user answers No.
-            If SelectCount > 16 Then
-                Dim result = MessageBox.Show("You have selected more than the allowed 16 tags" & vbNewLine & "Please reduce your selection accordingly",
+            If selectCount > 16 Then
+                MessageBox.Show("You have selected more than the allowed 16 tags" & vbNewLine & "Please reduce your selection accordingly",
                                             "Exceed Selection Limit",
                                             MessageBoxButtons.OK,
                                             MessageBoxIcon.Error)

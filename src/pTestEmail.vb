@@ -17,7 +17,7 @@ Public Class pTestEmail
             Return False
         End Try
     End Function
-    Private Sub BtnCancel_Load(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         DialogResult = DialogResult.Cancel
     End Sub
     Private Async Sub btnSend_Click(sender As Object, e As EventArgs) Handles btnSend.Click

@@ -269,14 +269,14 @@ Public Class ucDataTableView
             Next
 
             ' Hide unnecessary columns
-            Dim columnsToHide As New List(Of String) From {
+            Dim columnsToShow As New List(Of String) From {
             "Select", "sys_tag"
         }
 
             For Each column As DataGridViewColumn In dgvSelectedTags.Columns
                 ' Only "Select" and "sys_tag" stay visible. All other columns, including d_id and
                 ' p_pt_id, are hidden but still bound.
-                If Not columnsToHide.Contains(column.Name) Then
+                If Not columnsToShow.Contains(column.Name) Then
                     column.Visible = False
                 End If
             Next
@@ -634,37 +634,31 @@ Public Class ucDataTableView
         Try
             ' Calculate bucket range
             Dim bucketStart As DateTime
-            Dim bucketEnd As DateTime
             Dim nextBucketTime As DateTime
 
             Select Case interval.IntervalType
                 Case IntervalType.Minutes, IntervalType.Hours
                     ' For minute and hour intervals the slot runs from bucketTime to the next
-                    ' aligned time minus one second.
+                    ' aligned time.
                     bucketStart = bucketTime
                     nextBucketTime = AddInterval(bucketTime, interval)
-                    bucketEnd = nextBucketTime.AddSeconds(-1)
 
                 Case IntervalType.Days
                     ' Day slots start at midnight and span the interval's day count.
                     bucketStart = bucketTime.Date
                     nextBucketTime = AddInterval(bucketStart, interval)
-                    bucketEnd = nextBucketTime.AddSeconds(-1)
 
                 Case IntervalType.Months
                     bucketStart = New DateTime(bucketTime.Year, bucketTime.Month, 1)
                     nextBucketTime = bucketStart.AddMonths(1)
-                    bucketEnd = nextBucketTime.AddSeconds(-1)
 
                 Case IntervalType.Years
                     bucketStart = New DateTime(bucketTime.Year, 1, 1)
                     nextBucketTime = bucketStart.AddYears(1)
-                    bucketEnd = nextBucketTime.AddSeconds(-1)
 
                 Case Else
                     bucketStart = bucketTime
                     nextBucketTime = AddInterval(bucketTime, interval)
-                    bucketEnd = nextBucketTime.AddSeconds(-1)
             End Select
 
             ' Filter data within bucket range
@@ -958,7 +952,6 @@ Public Class ucDataTableView
                     IO.File.Delete(csvPath)
                 End If
                 IO.File.Move(filePath, csvPath)
-                filePath = csvPath
             End If
 
         Catch ex As Exception

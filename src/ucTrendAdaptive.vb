@@ -363,13 +363,13 @@ Public Class ucTrendAdaptive
                     ' Null readings are drawn at 0, but they were left out of allValues, so they
                     ' do not widen the Y range.
                     Dim val As Double = If(IsDBNull(row("v_value")), 0, Convert.ToDouble(row("v_value")))
-                    Dim itemq As String = row("v_quality").ToString()
+                    Dim quality As String = row("v_quality").ToString()
 
                     Dim newPoint As New DataPoint()
                     newPoint.SetValueXY(time, val)
 
                     ' Style point based on quality
-                    If itemq <> "GOOD" Then
+                    If quality <> "GOOD" Then
                         newPoint.MarkerStyle = MarkerStyle.Cross
                         newPoint.MarkerColor = Color.Red
                         newPoint.MarkerSize = 8
@@ -1102,7 +1102,7 @@ Public Class ucTrendAdaptive
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnZoomPreset3.Click
+    Private Sub btnZoomPreset3_Click(sender As Object, e As EventArgs) Handles btnZoomPreset3.Click
         ' Last 8 Hours
         Try
             Dim currentTime As DateTime = DateTime.Now
@@ -1115,7 +1115,7 @@ Public Class ucTrendAdaptive
         End Try
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btnZoomPreset4.Click
+    Private Sub btnZoomPreset4_Click(sender As Object, e As EventArgs) Handles btnZoomPreset4.Click
         ' Last 12 Hours
         Try
             Dim currentTime As DateTime = DateTime.Now
@@ -1282,18 +1282,11 @@ Public Class ucTrendAdaptive
             Dim currentRow As DataGridViewRow = dgvData.Rows(e.RowIndex)
 
             ' Toggle checkbox when clicking on any cell in the row
-            If TypeOf dgvData.DataSource Is DataView Then
-                Dim dv As DataView = CType(dgvData.DataSource, DataView)
-                Dim drv As DataRowView = CType(currentRow.DataBoundItem, DataRowView)
-                ' A null Select value throws in CBool, and the error is only written to the
-                ' console.
-                Dim currentValue As Boolean = CBool(drv("Select"))
-                drv("Select") = Not currentValue
-            Else
-                Dim drv As DataRowView = CType(currentRow.DataBoundItem, DataRowView)
-                Dim currentValue As Boolean = CBool(drv("Select"))
-                drv("Select") = Not currentValue
-            End If
+            Dim drv As DataRowView = CType(currentRow.DataBoundItem, DataRowView)
+            ' A null Select value throws in CBool, and the error is only written to the
+            ' console.
+            Dim currentValue As Boolean = CBool(drv("Select"))
+            drv("Select") = Not currentValue
 
             ' Repaints so the toggled checkbox shows at once.
             dgvData.Refresh()
