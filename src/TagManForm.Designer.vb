@@ -34,7 +34,7 @@ Partial Class TagManForm
         Me.TabControlMain = New System.Windows.Forms.TabControl()
         Me.TPStation = New System.Windows.Forms.TabPage()
         Me.StationList = New Scada.ucStationList()
-        Me.TPGatway = New System.Windows.Forms.TabPage()
+        Me.TPGateway = New System.Windows.Forms.TabPage()
         Me.GatewayList = New Scada.ucGatewayList()
         Me.TPStationType = New System.Windows.Forms.TabPage()
         Me.DeviceType = New Scada.ucDeviceType()
@@ -48,7 +48,7 @@ Partial Class TagManForm
         Me.SStrip.SuspendLayout()
         Me.TabControlMain.SuspendLayout()
         Me.TPStation.SuspendLayout()
-        Me.TPGatway.SuspendLayout()
+        Me.TPGateway.SuspendLayout()
         Me.TPStationType.SuspendLayout()
         Me.TPStationPara.SuspendLayout()
         Me.TPSysParaType.SuspendLayout()
@@ -133,7 +133,7 @@ Partial Class TagManForm
         'TabControlMain
         '
         Me.TabControlMain.Controls.Add(Me.TPStation)
-        Me.TabControlMain.Controls.Add(Me.TPGatway)
+        Me.TabControlMain.Controls.Add(Me.TPGateway)
         Me.TabControlMain.Controls.Add(Me.TPStationType)
         Me.TabControlMain.Controls.Add(Me.TPStationPara)
         Me.TabControlMain.Controls.Add(Me.TPSysParaType)
@@ -167,17 +167,17 @@ Partial Class TagManForm
         Me.StationList.Size = New System.Drawing.Size(1095, 391)
         Me.StationList.TabIndex = 0
         '
-        'TPGatway
+        'TPGateway
         '
-        Me.TPGatway.Controls.Add(Me.GatewayList)
-        Me.TPGatway.Location = New System.Drawing.Point(4, 26)
-        Me.TPGatway.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
-        Me.TPGatway.Name = "TPGatway"
-        Me.TPGatway.Padding = New System.Windows.Forms.Padding(3, 4, 3, 4)
-        Me.TPGatway.Size = New System.Drawing.Size(1101, 399)
-        Me.TPGatway.TabIndex = 1
-        Me.TPGatway.Text = "GatWayList"
-        Me.TPGatway.UseVisualStyleBackColor = True
+        Me.TPGateway.Controls.Add(Me.GatewayList)
+        Me.TPGateway.Location = New System.Drawing.Point(4, 26)
+        Me.TPGateway.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+        Me.TPGateway.Name = "TPGateway"
+        Me.TPGateway.Padding = New System.Windows.Forms.Padding(3, 4, 3, 4)
+        Me.TPGateway.Size = New System.Drawing.Size(1101, 399)
+        Me.TPGateway.TabIndex = 1
+        Me.TPGateway.Text = "GatWayList"
+        Me.TPGateway.UseVisualStyleBackColor = True
         '
         'GatewayList
         '
@@ -291,7 +291,7 @@ Partial Class TagManForm
         Me.SStrip.PerformLayout()
         Me.TabControlMain.ResumeLayout(False)
         Me.TPStation.ResumeLayout(False)
-        Me.TPGatway.ResumeLayout(False)
+        Me.TPGateway.ResumeLayout(False)
         Me.TPStationType.ResumeLayout(False)
         Me.TPStationPara.ResumeLayout(False)
         Me.TPSysParaType.ResumeLayout(False)
@@ -310,7 +310,7 @@ Partial Class TagManForm
     Friend WithEvents TSStatusLabel As ToolStripStatusLabel
     Friend WithEvents TabControlMain As TabControl
     Friend WithEvents TPStation As TabPage
-    Friend WithEvents TPGatway As TabPage
+    Friend WithEvents TPGateway As TabPage
     Friend WithEvents TPStationType As TabPage
     Friend WithEvents TPStationPara As TabPage
     Friend WithEvents StationList As ucStationList

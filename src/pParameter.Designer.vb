@@ -35,7 +35,7 @@ Partial Class pParameter
         Me.Cb_ParaName = New Scada.cbParaType()
         Me.txtAdditionFactor = New Scada.txt_box()
         Me.txtMulFactor = New Scada.txt_box()
-        Me.txtRegAddres = New Scada.txt_box()
+        Me.txtRegAddress = New Scada.txt_box()
         Me.Cb_DeviceType = New Scada.cbDeviceType()
         Me.btnCancel = New Scada.ScadaButton()
         Me.btnAdd = New Scada.ScadaButton()
@@ -178,21 +178,21 @@ Partial Class pParameter
         Me.txtMulFactor.txt_type = Scada.txt_box.txttype.Quantity
         Me.txtMulFactor.ValidBorderColor = System.Drawing.Color.LimeGreen
         '
-        'txtRegAddres
+        'txtRegAddress
         '
-        Me.txtRegAddres.Font = New System.Drawing.Font("Segoe UI", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.txtRegAddres.InvalidBorderColor = System.Drawing.Color.Red
-        Me.txtRegAddres.IsValidationEnabled = True
-        Me.txtRegAddres.Location = New System.Drawing.Point(28, 324)
-        Me.txtRegAddres.MaxLength = 5
-        Me.txtRegAddres.Name = "txtRegAddres"
-        Me.txtRegAddres.NormalBorderColor = System.Drawing.SystemColors.WindowFrame
-        Me.txtRegAddres.Size = New System.Drawing.Size(278, 33)
-        Me.txtRegAddres.TabIndex = 15
-        Me.txtRegAddres.Text = "0"
-        Me.txtRegAddres.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
-        Me.txtRegAddres.txt_type = Scada.txt_box.txttype.Numeric
-        Me.txtRegAddres.ValidBorderColor = System.Drawing.Color.LimeGreen
+        Me.txtRegAddress.Font = New System.Drawing.Font("Segoe UI", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtRegAddress.InvalidBorderColor = System.Drawing.Color.Red
+        Me.txtRegAddress.IsValidationEnabled = True
+        Me.txtRegAddress.Location = New System.Drawing.Point(28, 324)
+        Me.txtRegAddress.MaxLength = 5
+        Me.txtRegAddress.Name = "txtRegAddress"
+        Me.txtRegAddress.NormalBorderColor = System.Drawing.SystemColors.WindowFrame
+        Me.txtRegAddress.Size = New System.Drawing.Size(278, 33)
+        Me.txtRegAddress.TabIndex = 15
+        Me.txtRegAddress.Text = "0"
+        Me.txtRegAddress.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        Me.txtRegAddress.txt_type = Scada.txt_box.txttype.Numeric
+        Me.txtRegAddress.ValidBorderColor = System.Drawing.Color.LimeGreen
         '
         'Cb_DeviceType
         '
@@ -260,7 +260,7 @@ Partial Class pParameter
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.txtMulFactor)
         Me.Controls.Add(Me.Label3)
-        Me.Controls.Add(Me.txtRegAddres)
+        Me.Controls.Add(Me.txtRegAddress)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Cb_DeviceType)
@@ -285,7 +285,7 @@ Partial Class pParameter
     Friend WithEvents Label1 As Label
     Friend WithEvents Label2 As Label
     Friend WithEvents Label3 As Label
-    Friend WithEvents txtRegAddres As txt_box
+    Friend WithEvents txtRegAddress As txt_box
     Friend WithEvents Label4 As Label
     Friend WithEvents txtMulFactor As txt_box
     Friend WithEvents Label5 As Label

@@ -28,7 +28,7 @@ Public Class pParameter
 
                 If res_dr IsNot Nothing Then
 
-                    txtRegAddres.Text = res_dr.Item("p_add").ToString
+                    txtRegAddress.Text = res_dr.Item("p_add").ToString
                     txtMulFactor.Text = res_dr.Item("p_m").ToString
                     txtAdditionFactor.Text = res_dr.Item("p_c").ToString
                     Cb_DeviceType.Set_dt_id = res_dr.Item("p_dt_id").ToString
@@ -66,19 +66,19 @@ Public Class pParameter
 
             ' Comparing a numeric id with Nothing compares it with zero, so each selection must
             ' have an id above zero.
-            If (txtAdditionFactor.data_ok And txtMulFactor.data_ok And txtRegAddres.data_ok _
+            If (txtAdditionFactor.data_ok And txtMulFactor.data_ok And txtRegAddress.data_ok _
                 And Cb_ModbusDataFormat.Get_format_id > Nothing And Cb_ParaName.GetPtId > Nothing) _
                 And Cb_DeviceType.Get_dt_id > Nothing Then
                 ' validate that all data element have valid data
 
 
-                Dim regAddress As Integer = CInt(txtRegAddres.Text)
+                Dim regAddress As Integer = CInt(txtRegAddress.Text)
                 ' Accepts 0 to 99999, the range the five-character limit of the box allows.
                 If regAddress < 0 OrElse regAddress > 99999 Then
                     MessageBox.Show("Register address must be between 0 and 99,999.",
                         "Invalid Address", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    txtRegAddres.Focus()
-                    txtRegAddres.SelectAll()
+                    txtRegAddress.Focus()
+                    txtRegAddress.SelectAll()
                     Exit Sub
                 End If
 

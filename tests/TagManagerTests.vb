@@ -242,7 +242,7 @@ Public Class TagManagerTests
                                                    d.Cb_ParaName.Set_pt_id = pt
                                                    d.Cb_ModbusDataFormat.Set_format_id = 1
                                                    d.Cb_ModbusRegType.SetRegisterCode(4)
-                                                   d.txtRegAddres.Text = "3"
+                                                   d.txtRegAddress.Text = "3"
                                                    d.txtMulFactor.Text = "0.5"
                                                    d.txtAdditionFactor.Text = "0"
                                                    Press(d.btnAdd)
@@ -255,7 +255,7 @@ Public Class TagManagerTests
 
         ' Editing keeps the row and refreshes polling: a new factor scales the next reads.
         Using New DialogDriver(Of pParameter)(Sub(d)
-                                                   Assert.Equal("3", d.txtRegAddres.Text)
+                                                   Assert.Equal("3", d.txtRegAddress.Text)
                                                    d.txtMulFactor.Text = "2"
                                                    Press(d.btnAdd)
                                                End Sub)
@@ -266,7 +266,7 @@ Public Class TagManagerTests
         ' An address that is not a number is refused with a message.
         Dim addressMessages As Integer
         Using New DialogDriver(Of pParameter)(Sub(d)
-                                                   d.txtRegAddres.Text = "-"
+                                                   d.txtRegAddress.Text = "-"
                                                    addressMessages = MessagesOnPress(d.btnAdd)
                                                End Sub)
             Act(list, CInt(p("p_id")), "Edit")
