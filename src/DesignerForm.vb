@@ -23,8 +23,8 @@ Public Class DesignerForm
             DCanvas.GetType().GetProperty("DoubleBuffered", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(DCanvas, True, Nothing)
 
             ' Subscribed after CurrentScreen is set, so the fallback to screen properties in
-            ' ObjectSelectedSub has a screen.
-            AddHandler DCanvas.ObjectSelected, AddressOf ObjectSelectedSub
+            ' DCanvas_ObjectSelected has a screen.
+            AddHandler DCanvas.ObjectSelected, AddressOf DCanvas_ObjectSelected
 
             PopulateZoomComboBox()
             UpdateZoomDisplay()
@@ -152,7 +152,7 @@ Public Class DesignerForm
 
     End Sub
 
-    Private Sub ObjectSelectedSub()
+    Private Sub DCanvas_ObjectSelected()
         Try
             ' A single selection becomes SelectedObject. With several selected, the grid keeps the
             ' previous SelectedObject; with none, it shows the screen.

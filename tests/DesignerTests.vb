@@ -25,7 +25,7 @@ Public Class DesignerTests
         Dim f = OpenDesigner()
         Assert.Equal({"Button", "Circle", "Gauge", "Group", "Line", "Rectangle", "Text"}, f.lstToolbox.Items.Cast(Of String)())
         Assert.Contains("ListedScreen", f.lstScreens.Items.Cast(Of String)())
-        CallPrivate(f, "ObjectSelectedSub")
+        CallPrivate(f, "DCanvas_ObjectSelected")
         Assert.Same(f.DCanvas.CurrentScreen, f.propShape.SelectedObject)
         Dismiss(f)
     End Sub
@@ -48,7 +48,7 @@ Public Class DesignerTests
         ' A property edited in the grid, as the grid sets it, reaches the saved file.
         Dim text = objects.OfType(Of TextObject)().Single()
         f.DCanvas.SelectedObjects.Add(text)
-        CallPrivate(f, "ObjectSelectedSub")
+        CallPrivate(f, "DCanvas_ObjectSelected")
         Assert.Same(text, f.propShape.SelectedObject)
         TypeDescriptor.GetProperties(text)("ValueTag").SetValue(text, "P1.FLOW")
         TypeDescriptor.GetProperties(text)("ClickAction").SetValue(text, GraphicObject.ClickActionType.Navigation)
