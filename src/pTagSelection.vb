@@ -239,10 +239,7 @@ Public Class pTagSelection
             Dim row = dgvData.Rows(e.RowIndex)
             ' Toggle checkbox when clicking anywhere in the row
             Dim rowView = DirectCast(row.DataBoundItem, DataRowView)
-
-            ' Toggle the select value
             Dim currentValue = CBool(rowView("Select"))
-            ' A click anywhere in a row flips its tick.
             rowView("Select") = Not currentValue
 
             ' Refresh the grid to show the updated state
@@ -350,9 +347,9 @@ Public Class pTagSelection
             ' More than 16 always blocks closing. Zero blocks it only when the user answers No.
             If selectCount > 16 Then
                 MessageBox.Show("You have selected more than the allowed 16 tags" & vbNewLine & "Please reduce your selection accordingly",
-                                            "Exceed Selection Limit",
-                                            MessageBoxButtons.OK,
-                                            MessageBoxIcon.Error)
+                                "Exceed Selection Limit",
+                                MessageBoxButtons.OK,
+                                MessageBoxIcon.Error)
                 isValid = False
             End If
             If isValid Then
